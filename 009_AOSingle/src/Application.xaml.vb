@@ -1,0 +1,8 @@
+Imports System
+Imports System.Windows
+
+Partial Public Class Application
+    Inherits System.Windows.Application
+
+
+End Class

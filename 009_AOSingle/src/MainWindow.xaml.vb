@@ -1,0 +1,22 @@
+Imports System.Windows
+Imports System.Windows.Controls
+
+Partial Public Class MainWindow
+    Inherits Window
+    Public Sub New()
+        InitializeComponent()
+        ' Module discovery starts here, when the window is constructed.
+        DataContext = New MainViewModel()
+    End Sub
+
+    Private Sub BtnInfo_Click(sender As Object, e As RoutedEventArgs)
+        Dim aboutBox As New AboutBox(Me)
+        aboutBox.ShowDialog()
+    End Sub
+
+    Private Sub TextBox_TextChanged(sender As Object, e As TextChangedEventArgs)
+        ' Keeps the newest log line visible after each append.
+        TextBoxInfo.ScrollToEnd()
+    End Sub
+
+End Class

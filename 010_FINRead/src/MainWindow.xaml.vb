@@ -1,0 +1,39 @@
+Imports System.Windows
+Imports System.Windows.Controls
+
+Class MainWindow
+    Private _mainViewModel As MainViewModel
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler Loaded, AddressOf OnLoaded
+    End Sub
+
+    ''' <summary>
+    ''' The view model is created only after the window has loaded. DataContext is assigned before
+    ''' Init, so changes made by Init reach the bindings.
+    ''' </summary>
+    Private Sub OnLoaded(sender As Object, e As RoutedEventArgs)
+        ' Create the view model and assign it as DataContext
+        _mainViewModel = New MainViewModel()
+        DataContext = _mainViewModel
+
+        '  When the application window is closing, call the view model.
+        AddHandler Closing, AddressOf _mainViewModel.OnWindowClosing
+
+        _mainViewModel.Init()
+    End Sub
+
+    Private Sub BtnInfo_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        Dim aboutWindow As AboutBox = New AboutBox(Me)
+        aboutWindow.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the newest log entry in view as text is appended.
+    ''' </summary>
+    Private Sub TextBox_TextChanged(ByVal sender As Object, ByVal e As TextChangedEventArgs)
+        TextBoxInfo.ScrollToEnd()
+    End Sub
+
+End Class

@@ -1,0 +1,30 @@
+Imports System.Windows
+
+Public Class MainWindow
+    Private _mainViewModel As MainViewModel
+
+    Public Sub New()
+        InitializeComponent()
+        AddHandler Loaded, AddressOf OnLoaded
+    End Sub
+
+    ''' <summary>
+    ''' The view model is created only after the window has loaded; Init then locates modules and
+    ''' selects the first one found.
+    ''' </summary>
+    Private Sub OnLoaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+        _mainViewModel = New MainViewModel
+        DataContext = _mainViewModel
+        _mainViewModel.Init()
+    End Sub
+
+    Private Sub BtnInfo_Click(sender As Object, e As RoutedEventArgs)
+        Dim aboutDialog As New AboutBox(Me)
+        aboutDialog.ShowDialog()
+    End Sub
+
+    Private Sub TextBox_TextChanged(sender As Object, e As Controls.TextChangedEventArgs)
+        TextBoxInfo.ScrollToEnd()
+    End Sub
+
+End Class
