@@ -91,7 +91,7 @@ Public NotInheritable Class GalletecDriver
     <DllImport("galletecDevice.dll", _
                EntryPoint:="galletecGetBoardTTLVoltage", _
                CallingConvention:=CallingConvention.StdCall)>
-    Public Shared Function galletecGetBoardTTLVoltage(boardIndex As UInteger, ByRef voltage As UInteger) As UInteger
+    Public Shared Function galletecGetBoardTTLVoltage(boardIndex As UInteger, <Out()> ByRef voltage As UInteger) As UInteger
     End Function
 
     <DllImport("galletecDevice.dll", _
@@ -109,7 +109,7 @@ Public NotInheritable Class GalletecDriver
     <DllImport("galletecDevice.dll", _
                EntryPoint:="galletecGetModuleType", _
                CallingConvention:=CallingConvention.StdCall)>
-    Public Shared Function galletecGetModuleType(boardIndex As UInteger, moduleIndex As UInteger, ByRef moduleType As UInteger) As UInteger
+    Public Shared Function galletecGetModuleType(boardIndex As UInteger, moduleIndex As UInteger, <Out()> ByRef moduleType As UInteger) As UInteger
     End Function
 
     ''' <summary>
@@ -127,7 +127,7 @@ Public NotInheritable Class GalletecDriver
                                            ByRef generalInfo As GALLETECGeneralModuleInfo,
                                            moduleInfoSize As UInteger,
                                            moduleInfo As IntPtr,
-                                           ByRef infoSize As UInteger) As UInteger
+                                           <Out()> ByRef infoSize As UInteger) As UInteger
     End Function
 
     <DllImport("galletecDevice.dll", _
@@ -270,7 +270,7 @@ Public NotInheritable Class GalletecDriver
                CallingConvention:=CallingConvention.StdCall)>
     Public Shared Function galletecDIOGetDirection(boardIndex As UInteger,
                                               moduleIndex As UInteger,
-                                              ByRef direction As UInteger) As UInteger
+                                              <Out()> ByRef direction As UInteger) As UInteger
     End Function
 
     <DllImport("galletecDevice.dll", _
@@ -290,7 +290,7 @@ Public NotInheritable Class GalletecDriver
                CallingConvention:=CallingConvention.StdCall)>
     Public Shared Function galletecDIOGetFilterPicoseconds(boardIndex As UInteger,
                                                       moduleIndex As UInteger,
-                                                      ByRef filterPicoseconds As ULong) As UInteger
+                                                      <Out()> ByRef filterPicoseconds As ULong) As UInteger
     End Function
 
     ''' <summary>
@@ -337,7 +337,7 @@ Public NotInheritable Class GalletecDriver
     Public Shared Function galletecGetMaximumSampleFrequency(boardIndex As UInteger,
                                                         moduleIndex As UInteger,
                                                         numberOfChannels As UInteger,
-                                                        ByRef maximumSampleFrequency As Double) As UInteger
+                                                        <Out()> ByRef maximumSampleFrequency As Double) As UInteger
     End Function
     <DllImport("galletecDevice.dll", _
                EntryPoint:="galletecGetHWTriggerInfo", _
@@ -459,7 +459,7 @@ Public NotInheritable Class GalletecDriver
     Public Shared Function galletecAIGetChannelHardwareRange(boardIndex As UInteger,
                                                         moduleIndex As UInteger,
                                                         channelIndex As UInteger,
-                                                        ByRef rangeIndex As UInteger) As UInteger
+                                                        <Out()> ByRef rangeIndex As UInteger) As UInteger
     End Function
     ''' <summary>
     ''' Obsolete makes the compiler warn at every call site. galletecAISetChannelListAndFrequency takes
@@ -549,7 +549,7 @@ Public NotInheritable Class GalletecDriver
                CallingConvention:=CallingConvention.StdCall)>
     Public Shared Function galletecAnalogGetSelectedCalibration(boardIndex As UInteger,
                                                            moduleIndex As UInteger,
-                                                           ByRef calibrationID As UInteger) As UInteger
+                                                           <Out()> ByRef calibrationID As UInteger) As UInteger
     End Function
     <DllImport("galletecDevice.dll", _
                EntryPoint:="galletecAnalogSelectCalibration", _
@@ -638,7 +638,7 @@ Public NotInheritable Class GalletecDriver
                CallingConvention:=CallingConvention.StdCall)>
     Public Shared Function galletecPWMGetMaximumFrequency(boardIndex As UInteger,
                                                      moduleIndex As UInteger,
-                                                     ByRef maximumFrequency As Double) As UInteger
+                                                     <Out()> ByRef maximumFrequency As Double) As UInteger
     End Function
     ''' <summary>
     ''' The frequency and on-time are requested values. actualFrequency and actualOnTime return what
@@ -742,9 +742,8 @@ Public NotInheritable Class GalletecDriver
         ''' Size and ID left at 0.
         ''' </summary>
         Public Sub New(ID As UInteger)
-            ' Assigning a fresh default value first zeroes every field, including any not named
-            ' below. Size and ID are then written on top of that.
-            Me = New GALLETECSystemInfo()
+            ' A structure's fields start at zero, including any not named below. Size and ID are
+            ' written on top of that.
             ' Marshal.SizeOf gives the unmanaged size after the MarshalAs rules are applied. That
             ' is the size the driver expects, and it is not the managed size of the structure.
             Me.Size = CUInt(Marshal.SizeOf(GetType(GALLETECSystemInfo)))
@@ -769,7 +768,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4, CharSet:=CharSet.Unicode)>
     Public Structure GALLETECBoardInfo
         Public Sub New(ID As UInteger)
-            Me = New GALLETECBoardInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(GALLETECBoardInfo)))
             Me.ID = ID
 
@@ -844,7 +842,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure GALLETECBoardPCIInfo
         Public Sub New(ID As UInteger)
-            Me = New GALLETECBoardPCIInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(GALLETECBoardPCIInfo)))
             Me.ID = ID
 
@@ -872,7 +869,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4, CharSet:=CharSet.Unicode)>
     Public Structure GALLETECGeneralModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New GALLETECGeneralModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(GALLETECGeneralModuleInfo)))
             Me.ID = ID
             Me.ModuleDescription = ""
@@ -916,7 +912,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQHWTriggerInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQHWTriggerInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQHWTriggerInfo)))
             Me.ID = ID
 
@@ -939,7 +934,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQHWTriggerEnable
         Public Sub New(ID As UInteger)
-            Me = New ADQHWTriggerEnable()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQHWTriggerEnable)))
             Me.ID = ID
 
@@ -979,7 +973,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQDIModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQDIModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQDIModuleInfo)))
             Me.ID = ID
 
@@ -1024,7 +1017,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQDOModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQDOModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQDOModuleInfo)))
             Me.ID = ID
 
@@ -1051,7 +1043,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQDIOModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQDIOModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQDIOModuleInfo)))
             Me.ID = ID
 
@@ -1077,7 +1068,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQCNTRModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQCNTRModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQCNTRModuleInfo)))
             Me.ID = ID
 
@@ -1106,7 +1096,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQAIModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQAIModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQAIModuleInfo)))
             Me.ID = ID
 
@@ -1146,7 +1135,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQAOModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQAOModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQAOModuleInfo)))
             Me.ID = ID
 
@@ -1173,7 +1161,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQI2CModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQI2CModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQI2CModuleInfo)))
             Me.ID = ID
 
@@ -1200,7 +1187,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQPWMModuleInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQPWMModuleInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQPWMModuleInfo)))
             Me.ID = ID
 
@@ -1224,7 +1210,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4, CharSet:=CharSet.Unicode)>
     Public Structure ADQIRQInfo
         Public Sub New(ID As UInteger)
-            Me = New ADQIRQInfo()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQIRQInfo)))
             Me.ID = ID
 
@@ -1262,7 +1247,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQIRQEnable
         Public Sub New(ID As UInteger)
-            Me = New ADQIRQEnable()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQIRQEnable)))
             Me.ID = ID
 
@@ -1304,7 +1288,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure ADQIRQStatus
         Public Sub New(ID As UInteger)
-            Me = New ADQIRQStatus()
             Me.Size = CUInt(Marshal.SizeOf(GetType(ADQIRQStatus)))
             Me.ID = ID
 
@@ -1340,7 +1323,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure GALLETECConfigCNTR8254
         Public Sub New(ID As UInteger)
-            Me = New GALLETECConfigCNTR8254()
             Me.Size = CUInt(Marshal.SizeOf(GetType(GALLETECConfigCNTR8254)))
             Me.ID = ID
 
@@ -1367,7 +1349,6 @@ Public NotInheritable Class GalletecDriver
     <StructLayout(LayoutKind.Sequential, Pack:=4)>
     Public Structure GALLETECConfigCNTRCountDown32Bit
         Public Sub New(ID As UInteger)
-            Me = New GALLETECConfigCNTRCountDown32Bit()
             Me.Size = CUInt(Marshal.SizeOf(GetType(GALLETECConfigCNTRCountDown32Bit)))
             Me.ID = ID
 
