@@ -145,7 +145,7 @@ Public Class FormMain
     Private Sub FillFilterCombobox()
         CoBoxFilters.Items.Clear()
         If _selectedDiModule IsNot Nothing Then
-            For Each filter In _selectedDiModule.FilterTimes
+            For Each filter As ULong In _selectedDiModule.FilterTimes
                 CoBoxFilters.Items.Add(FormatFilterTime(filter))
             Next
             SelectFirstComboboxItem(CoBoxFilters)
