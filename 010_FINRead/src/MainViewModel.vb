@@ -288,7 +288,7 @@ Public Class MainViewModel
 
     ''' <summary>
     ''' Only a running read triggers a reset. The handler is removed first, so property changes
-    ''' raised by the reset no longer reach this view model.
+    ''' raised by the reset no longer reach this view model. Then the driver is closed.
     ''' </summary>
     Friend Sub OnWindowClosing(sender As Object, e As CancelEventArgs)
         ' Reset the module if a FIN read is still running
@@ -297,6 +297,7 @@ Public Class MainViewModel
             RemoveHandler _selectedModule.PropertyChanged, AddressOf MainViewModel_PropertyChanged
             _selectedModule.ResetModule()
         End If
+        _moduleLocator.Dispose()
     End Sub
 #End Region
 

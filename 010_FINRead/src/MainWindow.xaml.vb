@@ -10,18 +10,18 @@ Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' The view model is created only after the window has loaded. DataContext is assigned before
-    ''' Init, so changes made by Init reach the bindings.
+    ''' The view model is created only after the window has loaded. DataContext is assigned after
+    ''' Init, so the bindings read the modules that Init found.
     ''' </summary>
     Private Sub OnLoaded(sender As Object, e As RoutedEventArgs)
         ' Create the view model and assign it as DataContext
         _mainViewModel = New MainViewModel()
-        DataContext = _mainViewModel
 
         '  When the application window is closing, call the view model.
         AddHandler Closing, AddressOf _mainViewModel.OnWindowClosing
 
         _mainViewModel.Init()
+        DataContext = _mainViewModel
     End Sub
 
     Private Sub BtnInfo_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)

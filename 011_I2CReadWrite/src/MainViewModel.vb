@@ -106,6 +106,7 @@ Public Class MainViewModel : Implements INotifyPropertyChanged
                 NotifyPropertyChanged("SelectedModule")
                 ' ModuleDescription is derived from the selected module, so it changes with it.
                 NotifyPropertyChanged("ModuleDescription")
+                NotifyPropertyChanged("CanUseI2cModule")
             End If
         End Set
     End Property
@@ -538,6 +539,13 @@ Public Class MainViewModel : Implements INotifyPropertyChanged
         ' With the default shutdown mode, the application ends once the main window closes and no
         ' other window remains.
         Application.Current.MainWindow.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Closes the driver once the window is closed.
+    ''' </summary>
+    Friend Sub OnWindowClosed(sender As Object, e As EventArgs)
+        _moduleLocator.Dispose()
     End Sub
 
 End Class

@@ -10,12 +10,13 @@ Public Class MainWindow
 
     ''' <summary>
     ''' The view model is created only after the window has loaded; Init then locates modules and
-    ''' selects the first one found.
+    ''' selects the first one found, and the bindings read them once it is the DataContext.
     ''' </summary>
     Private Sub OnLoaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
         _mainViewModel = New MainViewModel
-        DataContext = _mainViewModel
+        AddHandler Closed, AddressOf _mainViewModel.OnWindowClosed
         _mainViewModel.Init()
+        DataContext = _mainViewModel
     End Sub
 
     Private Sub BtnInfo_Click(sender As Object, e As RoutedEventArgs)
