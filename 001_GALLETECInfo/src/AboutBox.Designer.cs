@@ -28,6 +28,7 @@ namespace GALLETECInfo
     {
       this.lblDescription = new System.Windows.Forms.Label();
       this.tBoxDescription = new System.Windows.Forms.TextBox();
+      this.btnOK = new System.Windows.Forms.Button();
       this.SuspendLayout();
       // 
       // lblDescription
@@ -53,14 +54,26 @@ namespace GALLETECInfo
       this.tBoxDescription.Size = new System.Drawing.Size(710, 150);
       this.tBoxDescription.TabIndex = 24;
       // 
+      // btnOK
+      // 
+      this.btnOK.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Right)));
+      this.btnOK.Location = new System.Drawing.Point(647, 184);
+      this.btnOK.Name = "btnOK";
+      this.btnOK.Size = new System.Drawing.Size(75, 23);
+      this.btnOK.TabIndex = 23;
+      this.btnOK.Text = "&OK";
+      // 
       // AboutBox
       // 
+      this.AcceptButton = this.btnOK;
       this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Inherit;
-      this.ClientSize = new System.Drawing.Size(734, 186);
+      this.CancelButton = this.btnOK;
+      this.ClientSize = new System.Drawing.Size(734, 215);
       this.ControlBox = false;
       this.Controls.Add(this.lblDescription);
       this.Controls.Add(this.tBoxDescription);
-      this.MinimumSize = new System.Drawing.Size(750, 225);
+      this.Controls.Add(this.btnOK);
+      this.MinimumSize = new System.Drawing.Size(750, 254);
       this.Name = "AboutBox";
       this.Text = "About GALLETECInfo";
       this.Load += new System.EventHandler(this.AboutBox_Load);
@@ -72,5 +85,6 @@ namespace GALLETECInfo
     #endregion
     private System.Windows.Forms.Label lblDescription;
     private System.Windows.Forms.TextBox tBoxDescription;
+    private System.Windows.Forms.Button btnOK;
   }
 }

@@ -1,3 +1,5 @@
+using System;
+using System.Reflection;
 using CYNOTEC.Boards;
 
 namespace GALLETECInfo
@@ -16,9 +18,19 @@ namespace GALLETECInfo
       lblDescription.Text = "CYNOTEC release " + majorVersion.ToString() + "." + minorVersion.ToString();
     }
 
+    /// <summary>
+    /// The same content as the other parts' about boxes, read from this program's assembly.
+    /// </summary>
     private void AboutBox_Load(object sender, System.EventArgs e)
     {
-
+      Assembly assembly = typeof(AboutBox).Assembly;
+      Text = "About " + assembly.GetCustomAttribute<AssemblyTitleAttribute>().Title;
+      tBoxDescription.Text = String.Join(Environment.NewLine,
+                                         assembly.GetCustomAttribute<AssemblyProductAttribute>().Product,
+                                         "Version " + assembly.GetName().Version,
+                                         assembly.GetCustomAttribute<AssemblyCopyrightAttribute>().Copyright,
+                                         assembly.GetCustomAttribute<AssemblyCompanyAttribute>().Company,
+                                         assembly.GetCustomAttribute<AssemblyDescriptionAttribute>().Description);
     }
   }
 }

@@ -408,6 +408,21 @@ EXPORT u32 galletecAISetChannelAndRange(u32 board, u32 m, u32 channel, u32 range
     return E_NONE;
 }
 
+/* the range a channel is set to: from the channel list, else from galletecAISetChannelAndRange, else 0 */
+EXPORT u32 galletecAIGetChannelHardwareRange(u32 board, u32 m, u32 channel, u32 *range)
+{
+    u32 e = check_module(board, m, T_AI);
+    if (e) return e;
+    if (channel >= 8) return E_AI_INVALID_CHANNEL_INDEX;
+    pthread_mutex_lock(&g_lock);
+    const Module *mod = &g_modules[m];
+    *range = mod->aiChannel == (int)channel ? (u32)mod->aiRange : 0;
+    for (int i = 0; i < mod->aiListCount; i++)
+        if (mod->aiList[i][0] == (int)channel) *range = (u32)mod->aiList[i][1];
+    pthread_mutex_unlock(&g_lock);
+    return E_NONE;
+}
+
 EXPORT u32 galletecAISetChannelListAndFrequency(u32 board, u32 m, const AIChannel *channels, u32 numberOfChannels,
                                                 double nominal, double *actual)
 {

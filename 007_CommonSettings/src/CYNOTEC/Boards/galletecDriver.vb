@@ -1542,5 +1542,94 @@ Public NotInheritable Class GalletecDriver
         Return CUInt(Marshal.SizeOf(GetType(GALLETECConfigCNTRCountDown32Bit)))
     End Function
 
+    ''' <summary>
+    ''' The CYNOTEC release these declarations belong to, which is not a driver export: the version
+    ''' of the assembly that holds them, major in the high 16 bits and minor in the low 16 bits.
+    ''' </summary>
+    Public Shared Function getCYNOTECReleaseNumber() As Integer
+        With GetType(GalletecDriver).Assembly.GetName().Version
+            Return (.Major << 16) Or .Minor
+        End With
+    End Function
+
+    ' Each structure's ALLOC_SIZE is the ID that its constructor takes.
+    Public Const GALLETEC_SYSTEM_INFO_ALLOC_SIZE As UInteger = GALLETECSystemInfo_ID
+    Public Const GALLETEC_BOARD_INFO_ALLOC_SIZE As UInteger = GALLETECBoardInfo_ID
+    Public Const GALLETEC_BOARD_PCI_INFO_ALLOC_SIZE As UInteger = GALLETECBoardPCIInfo_ID
+    Public Const GALLETEC_GENERAL_MODULE_INFO_ALLOC_SIZE As UInteger = GALLETECGeneralModuleInfo_ID
+    Public Const GALLETEC_HW_TRIGGER_INFO_ALLOC_SIZE As UInteger = ADQHWTriggerInfo_ID
+    Public Const GALLETEC_DI_MODULE_INFO_ALLOC_SIZE As UInteger = ADQDIModuleInfo_ID
+    Public Const GALLETEC_DO_MODULE_INFO_ALLOC_SIZE As UInteger = ADQDOModuleInfo_ID
+    Public Const GALLETEC_DIO_MODULE_INFO_ALLOC_SIZE As UInteger = ADQDIOModuleInfo_ID
+    Public Const GALLETEC_CNTR_MODULE_INFO_ALLOC_SIZE As UInteger = ADQCNTRModuleInfo_ID
+    Public Const GALLETEC_AI_MODULE_INFO_ALLOC_SIZE As UInteger = ADQAIModuleInfo_ID
+    Public Const GALLETEC_AO_MODULE_INFO_ALLOC_SIZE As UInteger = ADQAOModuleInfo_ID
+    Public Const GALLETEC_I2C_MODULE_INFO_ALLOC_SIZE As UInteger = ADQI2CModuleInfo_ID
+    Public Const GALLETEC_PWM_MODULE_INFO_ALLOC_SIZE As UInteger = ADQPWMModuleInfo_ID
+    Public Const GALLETEC_IRQ_INFO_ALLOC_SIZE As UInteger = ADQIRQInfo_ID
+
+    ' Module types, as GalletecConstants.GALLETEC_MODULE_TYPE_*.
+    Public Const GALLETEC_MODULE_TYPE_DIGITAL_INPUT As UInteger = &H30000
+    Public Const GALLETEC_MODULE_TYPE_DIGITAL_OUTPUT As UInteger = &H30001
+    Public Const GALLETEC_MODULE_TYPE_DIGITAL_INPUT_OUTPUT As UInteger = &H30002
+    Public Const GALLETEC_MODULE_TYPE_COUNTER As UInteger = &H30003
+    Public Const GALLETEC_MODULE_TYPE_EXTERNAL_INTERRUPT As UInteger = &H30004
+    Public Const GALLETEC_MODULE_TYPE_ANALOG_INPUT As UInteger = &H30005
+    Public Const GALLETEC_MODULE_TYPE_ANALOG_OUTPUT As UInteger = &H30006
+    Public Const GALLETEC_MODULE_TYPE_I2C As UInteger = &H30007
+    Public Const GALLETEC_MODULE_TYPE_PWM As UInteger = &H30008
+    Public Const GALLETEC_MODULE_TYPE_FIN As UInteger = &H30009
+    Public Const GALLETEC_MODULE_TYPE_I2SO As UInteger = &H3000A
+
+    Public Const GALLETEC_DIO_DIRECTION_INPUT As UInteger = &H40000
+    Public Const GALLETEC_DIO_DIRECTION_OUTPUT As UInteger = &H40001
+
+    ' Bits of GALLETECBoardInfo.BusType.
+    Public Const GALLETEC_BUS_TYPE_PCI As UInteger = &H1
+    Public Const GALLETEC_BUS_TYPE_USB As UInteger = &H2
+    Public Const GALLETEC_BUS_TYPE_PXIE As UInteger = &H4
+    Public Const GALLETEC_BUS_TYPE_ETHERNET As UInteger = &H8
+
+    ' Bits of GALLETECBoardInfo.TTLVoltageLevel, and the level galletecGetBoardTTLVoltage gives.
+    Public Const GALLETEC_BOARD_TTL_VOLTAGE_LOW As UInteger = &H1
+    Public Const GALLETEC_BOARD_TTL_VOLTAGE_HIGH As UInteger = &H2
+
+    ' GALLETECGeneralModuleInfo.ClockType: GalletecConstants' CLOCK_TYPE NONE, SOFTWARE and HARDWARE.
+    Public Const GALLETEC_MODULE_CLOCK_TYPE_FIXED As UInteger = &H80000
+    Public Const GALLETEC_MODULE_CLOCK_TYPE_CONTROLLED_PASSIVE As UInteger = &H80001
+    Public Const GALLETEC_MODULE_CLOCK_TYPE_CONTROLLED_ACTIVE As UInteger = &H80002
+
+    ' ADQCNTRModuleInfo.CounterType: an 8254 (GalletecConstants.GALLETEC_CNTR_TYPE_8254) counts down.
+    Public Const GALLETEC_CNTR_MODULE_TYPE_DOWN As UInteger = &H90000
+    Public Const GALLETEC_CNTR_MODULE_TYPE_UP As UInteger = &H90002
+    Public Const GALLETEC_CNTR_MODULE_TYPE_UP_DOWN As UInteger = &H90003
+
+    ' Bits of ADQCNTRModuleInfo.ClockSources (GalletecConstants.GALLETEC_CNTR_CLOCK_SOURCE_* &H50001,
+    ' &H50002 carry the external and internal bits).
+    Public Const GALLETEC_CNTR_MODULE_CLOCK_SOURCES_EXTERNAL As UInteger = &H1
+    Public Const GALLETEC_CNTR_MODULE_CLOCK_SOURCES_INTERNAL As UInteger = &H2
+    Public Const GALLETEC_CNTR_MODULE_CLOCK_SOURCES_PXIE As UInteger = &H4
+
+    ' The selected calibration, as GalletecConstants.GALLETEC_CALIBRATION_FACTORY and _USER_1.
+    Public Const GALLETEC_ANALOG_CALIBRATION_ENABLE_FACTORY As UInteger = &H70000
+    Public Const GALLETEC_ANALOG_CALIBRATION_ENABLE_USER As UInteger = &H70001
+
+    ' ADQAIRange/ADQAORange.PhysicalUnit: VOLT and AMPERE as GalletecConstants.GALLETEC_PHYSICAL_UNIT_*
+    ' (OHM is &HA0002), the others after them.
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_VOLT As UInteger = &HA0000
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_AMPERE As UInteger = &HA0001
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_NONE As UInteger = &HA0003
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_RPM As UInteger = &HA0004
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_LUX As UInteger = &HA0005
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_DEGREE As UInteger = &HA0006
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_RAD As UInteger = &HA0007
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_RADIAN_PER_SEC As UInteger = &HA0008
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_3D_COMPASS_DEGREE As UInteger = &HA0009
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_G_FORCE As UInteger = &HA000A
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_GAUSS As UInteger = &HA000B
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_HUMIDITY As UInteger = &HA000C
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_PASCAL As UInteger = &HA000D
+    Public Const GALLETEC_RANGE_PHYSICAL_UNIT_CELCIUS As UInteger = &HA000E
+
 End Class
 End Namespace
