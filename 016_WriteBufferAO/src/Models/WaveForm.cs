@@ -57,14 +57,15 @@ namespace WriteBufferAO.Models
                 // time in seconds since startup
                 var secondsSinceStartup = idx / _outputFrequency;
 
-                // calculate begin > end interpolated values (frequency, physical min, physical max)
-                var signalFrequency = signalSettings.SignalBeginFrequency + secondsSinceStartup * frequencyIncrement;
+                // calculate begin > end interpolated values (physical min, physical max) and the
+                // frequency's mean since startup, so the cycles counted below integrate the sweep
+                var signalFrequency = signalSettings.SignalBeginFrequency + secondsSinceStartup * frequencyIncrement / 2.0;
                 var signalMinimum = signalSettings.SignalBeginPhysicalMin + secondsSinceStartup * minimumIncrement;
                 // Math.Floor below keeps the cycle fraction in [0, 1) for negative values too;
                 // e.g. -0.25 becomes 0.75.
                 var signalMaximum = signalSettings.SignalBeginPhysicalMax + secondsSinceStartup * maximumIncrement;
 
-                // calculate cycle time for current signal frequency
+                // calculate cycle time: the cycles since startup at the mean frequency
                 var cycleTime = secondsSinceStartup * signalFrequency + signalSettings.PhaseShift;
 
                 // normalize cycle time to interval [0, 1.0]

@@ -248,6 +248,7 @@ namespace WriteBufferAO.ViewModels
                 // Progress is only reported every 100000 values, so 250000 values give reports at
                 // 100000 and 200000; this line shows the true total.
                 NumValuesReadFromFile = _arbitraryValues.Count;
+                RaisePropertyChanged(nameof(IsGeneratorInputValid));
             }
         }
 
@@ -425,7 +426,7 @@ namespace WriteBufferAO.ViewModels
                 // matches the header it is in range.
                 int columnIndex = _selectedCsvColumnHeader.ColumnIndex;
 
-                Messenger.Default.Send(new InfoMessage($"Start reading CSV file: column: {_selectedCsvColumnHeader.ColumnName}"));
+                Messenger.Default.Send(new InfoMessage($"Start reading CSV file: column: {_selectedCsvColumnHeader.ColumnName}"), GalletecCommon.MessengerContextInfo);
 
                 while ((line = sr.ReadLine()) != null)
                 {
@@ -440,7 +441,7 @@ namespace WriteBufferAO.ViewModels
                             // is taken from the system settings.
                             if (!double.TryParse(str[columnIndex], out double value))
                             {
-                                Messenger.Default.Send(new InfoMessage($"Reading CSV file line number {lineNo}: cannot convert value: {str[columnIndex]}"));
+                                Messenger.Default.Send(new InfoMessage($"Reading CSV file line number {lineNo}: cannot convert value: {str[columnIndex]}"), GalletecCommon.MessengerContextInfo);
                                 break;
                             }
                             _arbitraryValues.Add(value);
@@ -455,7 +456,7 @@ namespace WriteBufferAO.ViewModels
                         }
                         else
                         {
-                            Messenger.Default.Send(new InfoMessage($"Reading CSV file: skipping line number: {lineNo}"));
+                            Messenger.Default.Send(new InfoMessage($"Reading CSV file: skipping line number: {lineNo}"), GalletecCommon.MessengerContextInfo);
                         }
                     }
                     lineNo++;

@@ -178,6 +178,15 @@ namespace WriteBufferAO.ViewModels
             Application.Current.MainWindow.Close();
         }
 
+        /// <summary>
+        /// Called once the window has closed: stops what still runs and closes the driver.
+        /// </summary>
+        public void OnWindowClosed()
+        {
+            StopRunningModules();
+            _boardLocator.CloseGalletecDriver();
+        }
+
         private bool CanCloseApplication(object obj)
         {
             return true;
