@@ -311,7 +311,7 @@ Public Class MainViewModel
             ' Backing fields are written directly because the value comes from code, not from user
             ' text. Both error entries are dropped since both texts are replaced.
             _digitalValueText = _digitalValue.ToString()
-            _physicalValueText = GalletecCommon.FormatDoubleValue(_physicalToWrite)
+            _physicalValueText = GalletecCommon.FormatPhysicalValue(_physicalToWrite)
             _errorInfo.Remove(NameOf(PhysicalValueText))
             _errorInfo.Remove(NameOf(DigitalValueText))
             NotifyPropertyChanged(NameOf(PhysicalValueText))
@@ -354,7 +354,7 @@ Public Class MainViewModel
                 ' physical value of the count the module will actually get.
                 _physicalToWrite = _selectedAoRange.DigitalToPhysical(selectedDigitalValue)
                 ' The text box then shows that value instead of what was typed.
-                _physicalValueText = GalletecCommon.FormatDoubleValue(_physicalToWrite)
+                _physicalValueText = GalletecCommon.FormatPhysicalValue(_physicalToWrite)
                 _digitalValue = selectedDigitalValue
                 _digitalValueText = selectedDigitalValue.ToString()
                 ' Errors
@@ -404,7 +404,7 @@ Public Class MainViewModel
                 _digitalValue = selectedDigitalValue
                 ' The count is used as entered. Only the physical side is derived from it.
                 _physicalToWrite = _selectedAoRange.DigitalToPhysical(digitalValueToValidate)
-                _physicalValueText = GalletecCommon.FormatDoubleValue(_physicalToWrite)
+                _physicalValueText = GalletecCommon.FormatPhysicalValue(_physicalToWrite)
                 ' Errors
                 _errorInfo.Remove(NameOf(DigitalValueText))
                 _errorInfo.Remove(NameOf(PhysicalValueText))
@@ -527,6 +527,13 @@ Public Class MainViewModel
     End Sub
 
     ''' <summary>
+    ''' Closes the driver once the window is closed.
+    ''' </summary>
+    Public Sub OnWindowClosed(sender As Object, e As EventArgs)
+        _moduleLocator.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' Property changed of AoModule propagated to relevant properties in this class
     ''' </summary>
     ''' <param name="propertyName"></param>
@@ -540,9 +547,10 @@ Public Class MainViewModel
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     Private Sub MainViewModel_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
-        ' This handler serves both the locator callback and the selected module's events. Only
-        ' ModuleInfoText is acted on.
-        If e.PropertyName = NameOf(AoModule.ModuleInfoText) Then
+        ' This handler serves both the locator callback and the selected module's events.
+        If e.PropertyName = NameOf(ModuleLocator.InfoText) Then
+            AppendInfoText(_moduleLocator.InfoText)
+        ElseIf e.PropertyName = NameOf(AoModule.ModuleInfoText) Then
             ' The text is read from the selected module, not from the sender.
             AppendInfoText(_selectedModule.ModuleInfoText)
         End If

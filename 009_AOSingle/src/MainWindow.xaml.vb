@@ -6,7 +6,9 @@ Partial Public Class MainWindow
     Public Sub New()
         InitializeComponent()
         ' Module discovery starts here, when the window is constructed.
-        DataContext = New MainViewModel()
+        Dim viewModel As New MainViewModel()
+        AddHandler Closed, AddressOf viewModel.OnWindowClosed
+        DataContext = viewModel
     End Sub
 
     Private Sub BtnInfo_Click(sender As Object, e As RoutedEventArgs)

@@ -275,7 +275,7 @@ void acquisition_reset(u32 m)
     free(mod->outValues);
     mod->outValues = NULL;
     mod->outActive = mod->outStopped = 0;
-    mod->outSingle = 0;
+    mod->outSingle = mod->type == T_AO ? to_digital(&g_aoRange, 0) : 0;   /* AO: 0 V */
     mod->aiListCount = 0;
     mod->aiChannel = mod->aiRange = 0;
     mod->trigArmed = 0;
