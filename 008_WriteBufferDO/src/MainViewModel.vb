@@ -57,7 +57,16 @@ Public Class MainViewModel
         ' CanSelectModule depends on how many modules were found, so it is re-raised after the
         ' locator has searched.
         RaisePropertyChanged("CanSelectModule")
+        ' Start generates the values with the selected generator, so one is selected from the start.
+        SelectedGenerator = _valueGenerators(0)
         InitDispatcherTimer()
+    End Sub
+
+    ''' <summary>
+    ''' Closes the driver once the window has closed.
+    ''' </summary>
+    Public Sub OnWindowClosed(sender As Object, e As EventArgs)
+        _moduleLocator.Dispose()
     End Sub
 
 
@@ -383,6 +392,7 @@ Public Class MainViewModel
                 ' The button label follows the idle state: "Start" when idle, "Stop" otherwise.
                 ButtonContent = If(_isModuleIdle, "Start", "Stop")
                 RaisePropertyChanged("IsModuleIdle")
+                RaisePropertyChanged("CanSelectModule")
             End If
         End Set
     End Property
