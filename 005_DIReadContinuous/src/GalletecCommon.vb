@@ -11,6 +11,7 @@ Public Class GalletecCommon
 		AcquisitionStarted
 		AcquisitionEnded
 		AcquisitionErrorOccurred
+		SoftwareTriggerRequest
 	End Enum
 
 	Private Const _oneMicrosecond As Double = 0.000001
