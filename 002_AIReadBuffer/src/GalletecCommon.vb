@@ -486,6 +486,7 @@ Public Class AnalogInputModule
       Dim errorCode As UInteger = galletecAISetChannelListAndFrequency(BoardIndex, ModuleIndex, _channelList, NumberOfChannels, DesiredSampleFrequency, _actualSampleFrequency)
       If errorCode <> GalletecErrors.GALLETEC_ERROR_NONE Then
          SetFunctionErrorInfo("galletecAISetChannelListAndFrequency", errorCode)
+         Throw New ApplicationException(InfoText)
       End If
    End Sub
 

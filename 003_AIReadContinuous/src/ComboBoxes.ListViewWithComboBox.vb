@@ -24,4 +24,19 @@ Public Class ListViewWithComboBox
         If msg.Msg = WM_VSCROLL OrElse msg.Msg = WM_HSCROLL OrElse msg.Msg = WM_MOUSEWHEEL Then Focus()
         MyBase.WndProc(msg)
     End Sub
+
+    ''' <summary>
+    ''' ListView.HitTest, with the subitem found from the column widths: Mono's names the first
+    ''' subitem wherever the row is hit.
+    ''' </summary>
+    Public Shadows Function HitTest(ByVal x As Integer, ByVal y As Integer) As ListViewHitTestInfo
+        Dim info As ListViewHitTestInfo = MyBase.HitTest(x, y)
+        If info.Item Is Nothing Then Return info
+        Dim left As Integer = info.Item.Bounds.Left
+        For i As Integer = 0 To Math.Min(Columns.Count, info.Item.SubItems.Count) - 1
+            left += Columns(i).Width
+            If x < left Then Return New ListViewHitTestInfo(info.Item, info.Item.SubItems(i), info.Location)
+        Next
+        Return New ListViewHitTestInfo(info.Item, Nothing, info.Location)
+    End Function
 End Class

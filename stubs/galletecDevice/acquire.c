@@ -243,7 +243,8 @@ static u32 take(u32 m, u32 n, u32 *values, int wait, u32 *returned, int frames)
         u64 due = samples_due(mod, now);
         int timedOut = mod->inWaitingTrigger && mod->inTimeoutMs && mod->inTimeoutMs != INFINITE_TIMEOUT
             && now - mod->inArmedAt > mod->inTimeoutMs / 1000.0;
-        if (due >= n || !wait || acquisition_over(mod) || timedOut) {
+        int last = mod->inStopAfter && mod->inTaken + due >= mod->inStopAfter;   /* up to the stop count */
+        if (due >= n || last || !wait || acquisition_over(mod) || timedOut) {
             if (due > n) due = n;
             for (u32 i = 0; i < due; i++) {
                 double t = mod->inStart + (mod->inSegmentTaken + i) / mod->rate;
@@ -466,6 +467,23 @@ EXPORT u32 galletecAIReadContinuousStart(u32 board, u32 m, u32 notifyAfter, u64 
     if (callback) return E_UNSUPPORTED;
     pthread_mutex_lock(&g_lock);
     e = start_checked(m, 1, stopAfter);
+    /* armed with waitForTrigger: the start returns at the start edge, at galletecStop, or with a
+     * time-out (then the acquisition is stopped) */
+    Module *mod = &g_modules[m];
+    while (!e && mod->inWaitingTrigger && mod->inTimeoutMs && !mod->inStopRequest) {
+        parse_inputs();
+        double now = stub_now();
+        samples_due(mod, now);
+        if (!mod->inWaitingTrigger) break;
+        if (mod->inTimeoutMs != INFINITE_TIMEOUT && now - mod->inArmedAt > mod->inTimeoutMs / 1000.0) {
+            mod->inRunning = 0;
+            e = E_TIMEOUT;
+            break;
+        }
+        pthread_mutex_unlock(&g_lock);
+        stub_sleep(0.005);
+        pthread_mutex_lock(&g_lock);
+    }
     pthread_mutex_unlock(&g_lock);
     return e;
 }
