@@ -385,6 +385,14 @@ namespace PinAssignment
         #region Ctor
 
         /// <summary>
+        /// Under Mono PdfSharp draws text only through a font resolver, set before the first XFont.
+        /// </summary>
+        static FormMain()
+        {
+            PdfSharp.Fonts.GlobalFontSettings.FontResolver = new DejaVuFontResolver();
+        }
+
+        /// <summary>
         /// Builds the form in three stages: designer controls, then the connector tree, then every
         /// connector control. The list views are filled later, in FormMain_Load, from these same
         /// connector controls.

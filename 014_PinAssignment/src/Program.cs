@@ -49,6 +49,16 @@ namespace PinAssignment
 
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
+            Run();
+        }
+
+        /// <summary>
+        /// Mono loads the types of FormMain's fields when it compiles the method that creates the
+        /// form, so that method is this one, compiled only once the handler is attached.
+        /// </summary>
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+        private static void Run()
+        {
             Application.Run(new FormMain());
         }
 
