@@ -7,6 +7,7 @@ Imports System.Windows
 ''' </summary>
 Public Class MainViewModel
     Inherits ErrorInfoViewModelBase
+    Implements IDisposable
 
 #Region " Private Variables "
     Private ReadOnly _moduleLocator As ModuleLocator
@@ -442,14 +443,26 @@ Public Class MainViewModel
 #End Region
 
     ''' <summary>
+    ''' The window calls this when it closes: an enabled IRQ is disabled and the driver closed.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If (_selectedModule IsNot Nothing) AndAlso Not _selectedModule.IsModuleIdle Then
+            _selectedModule.DisableInterrupt()
+        End If
+        _moduleLocator.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' Shared by the module locator, the selected module and the tab view models. Texts are read
-    ''' from _selectedModule, not from sender.
+    ''' from _selectedModule and the locator, not from sender.
     ''' </summary>
     Private Sub MainViewModel_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
         If e.PropertyName = "ModuleInfoText" Then
             AppendInfoText(_selectedModule.ModuleInfoText)
         ElseIf e.PropertyName = "ModuleErrorText" Then
             AppendInfoText(_selectedModule.ModuleErrorText)
+        ElseIf e.PropertyName = "InfoText" Then
+            AppendInfoText(_moduleLocator.InfoText)
         ElseIf e.PropertyName = "IsModuleIdle" Then
             UpdateModuleIdleStatus()
         ElseIf e.PropertyName = "IsInputValid" Then

@@ -158,7 +158,7 @@ Public Class ModuleLocator
         Dim subModuleInfo As ADQDIModuleInfo = New ADQDIModuleInfo(262145UI)
         ' The buffer size and the size passed to the driver are both subModuleInfo.Size, so
         ' the two stay equal.
-        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(subModuleInfo.Size)
+        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
 
         ' Copies the constructor-set fields into the buffer so the driver receives them. False
         ' is passed because a fresh AllocHGlobal block holds no earlier structure to release.
@@ -192,7 +192,7 @@ Public Class ModuleLocator
         Dim numberOfBytes As UInteger
         Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
         Dim subModuleInfo As ADQDIOModuleInfo = New ADQDIOModuleInfo(GALLETEC_DIO_INPUT)
-        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(subModuleInfo.Size)
+        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
 
         Marshal.StructureToPtr(subModuleInfo, moduleInfoPtr, False)
 
@@ -220,7 +220,7 @@ Public Class ModuleLocator
         Dim numberOfBytes As UInteger
         Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
         Dim subModuleInfo As ADQDOModuleInfo = New ADQDOModuleInfo(GALLETEC_DIO_INPUT)
-        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(subModuleInfo.Size)
+        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
 
         Marshal.StructureToPtr(subModuleInfo, moduleInfoPtr, False)
 
@@ -293,7 +293,7 @@ Public Class ModuleLocator
         Dim numberOfBytes As UInteger
         Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
         Dim subModuleInfo As ADQAIModuleInfo = New ADQAIModuleInfo(393216UI)
-        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(subModuleInfo.Size)
+        Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
 
         Marshal.StructureToPtr(subModuleInfo, moduleInfoPtr, False)
 

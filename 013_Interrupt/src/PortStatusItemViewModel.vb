@@ -8,7 +8,7 @@ Public Class PortStatusItemViewModel
     Public Sub New(bitNumber As Integer, statusErrorEnabled As Boolean, faultRecoveryEnabled As Boolean)
         _BitNumber = bitNumber
         ' Single-bit mask for this bit, for example bit 3 gives 8.
-        _BinaryValue = CType(1 << bitNumber, UInt32)
+        _BinaryValue = 1UI << bitNumber
         _StatusErrorSupported = statusErrorEnabled
         _FaultRecoverySupported = faultRecoveryEnabled
     End Sub
