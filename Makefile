@@ -1,12 +1,13 @@
 # The samples' one build: the native stand-ins (stubs/), then every project of GALLETEC.sln.
-#   make test   builds everything and runs all tests (forms open under a virtual X display)
+#   make test   builds everything and runs all tests (forms open under a virtual X display, which
+#               must not reset when its last client leaves: test processes connect one after another)
 #   make build  builds everything
 
 build: stubs
 	dotnet build GALLETEC.sln
 
 test: stubs
-	xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test GALLETEC.sln
+	xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" dotnet test GALLETEC.sln
 
 stubs:
 	$(MAKE) -C stubs
