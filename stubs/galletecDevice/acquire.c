@@ -15,7 +15,6 @@ typedef struct {
 } HWTriggerEnable;
 #pragma pack(pop)
 
-#define DI_MODULE 0
 #define DO_MODULE 1
 #define AO_MODULE 8
 #define INFINITE_TIMEOUT 0xFFFFFFFFu
@@ -29,7 +28,7 @@ static int g_diFollowsDo;
 static double g_counterClock;
 static int g_parsedVersion = -1;
 
-static void parse_inputs(void)
+void parse_inputs(void)
 {
     input_refresh();
     if (g_parsedVersion == g_inputVersion) return;
@@ -109,7 +108,7 @@ double ai_voltage(int channel, double t)
 u32 port_value(u32 m, double t)
 {
     const Module *mod = &g_modules[m];
-    u32 mask = mod->widthBits >= 32 ? 0xFFFFFFFFu : (1u << mod->widthBits) - 1;
+    u32 mask = width_mask(mod->widthBits);
     if (mod->type == T_DI) return (g_diFollowsDo ? output_digital(DO_MODULE, t) : pattern_at(&g_di, t)) & mask;
     if (mod->type == T_DIO) return (mod->direction == DIO_OUTPUT ? output_digital(m, t) : pattern_at(&g_dio, t)) & mask;
     if (mod->type == T_DO) return output_digital(m, t) & mask;
@@ -186,7 +185,6 @@ static void start_acquisition(Module *mod, int continuous, u64 stopAfter)
 {
     double now = stub_now();
     mod->inRunning = 1;
-    mod->inContinuous = continuous;
     mod->inStopRequest = 0;
     mod->inEnded = 0;
     mod->inTaken = 0;
@@ -224,6 +222,21 @@ static u64 samples_due(Module *mod, double now)
     }
 }
 
+/* waiting for the start trigger longer than the time-out of galletecEnableHWTrigger */
+static int trigger_timed_out(const Module *mod, double now)
+{
+    return mod->inWaitingTrigger && mod->inTimeoutMs && mod->inTimeoutMs != INFINITE_TIMEOUT
+        && now - mod->inArmedAt > mod->inTimeoutMs / 1000.0;
+}
+
+/* lets the other threads at the board for a while (called under g_lock) */
+static void sleep_unlocked(double seconds)
+{
+    pthread_mutex_unlock(&g_lock);
+    stub_sleep(seconds);
+    pthread_mutex_lock(&g_lock);
+}
+
 static int acquisition_over(const Module *mod)
 {
     return !mod->inRunning || mod->inEnded || mod->inStopRequest
@@ -241,8 +254,7 @@ static u32 take(u32 m, u32 n, u32 *values, int wait, u32 *returned, int frames)
         parse_inputs();
         double now = stub_now();
         u64 due = samples_due(mod, now);
-        int timedOut = mod->inWaitingTrigger && mod->inTimeoutMs && mod->inTimeoutMs != INFINITE_TIMEOUT
-            && now - mod->inArmedAt > mod->inTimeoutMs / 1000.0;
+        int timedOut = trigger_timed_out(mod, now);
         int last = mod->inStopAfter && mod->inTaken + due >= mod->inStopAfter;   /* up to the stop count */
         if (due >= n || last || !wait || acquisition_over(mod) || timedOut) {
             if (due > n) due = n;
@@ -258,9 +270,7 @@ static u32 take(u32 m, u32 n, u32 *values, int wait, u32 *returned, int frames)
             break;
         }
         double wake = mod->inWaitingTrigger ? 0.005 : (n - due) / mod->rate;
-        pthread_mutex_unlock(&g_lock);
-        stub_sleep(wake < 0.005 ? wake : 0.005);
-        pthread_mutex_lock(&g_lock);
+        sleep_unlocked(wake < 0.005 ? wake : 0.005);
     }
     pthread_mutex_unlock(&g_lock);
     if (returned) *returned = count;
@@ -367,9 +377,7 @@ static u32 read_status(u32 m, int waitForIdle, u32 *available, int *running)
             if (running) *running = busy;
             break;
         }
-        pthread_mutex_unlock(&g_lock);
-        stub_sleep(0.005);
-        pthread_mutex_lock(&g_lock);
+        sleep_unlocked(0.005);
     }
     pthread_mutex_unlock(&g_lock);
     return E_NONE;
@@ -475,14 +483,12 @@ EXPORT u32 galletecAIReadContinuousStart(u32 board, u32 m, u32 notifyAfter, u64 
         double now = stub_now();
         samples_due(mod, now);
         if (!mod->inWaitingTrigger) break;
-        if (mod->inTimeoutMs != INFINITE_TIMEOUT && now - mod->inArmedAt > mod->inTimeoutMs / 1000.0) {
+        if (trigger_timed_out(mod, now)) {
             mod->inRunning = 0;
             e = E_TIMEOUT;
             break;
         }
-        pthread_mutex_unlock(&g_lock);
-        stub_sleep(0.005);
-        pthread_mutex_lock(&g_lock);
+        sleep_unlocked(0.005);
     }
     pthread_mutex_unlock(&g_lock);
     return e;
@@ -560,7 +566,7 @@ EXPORT u32 galletecWriteSingle(u32 board, u32 m, u32 value)
         free(mod->outValues);
         mod->outValues = NULL;
         mod->outActive = 0;
-        mod->outSingle = mod->widthBits >= 32 ? value : value & ((1u << mod->widthBits) - 1);
+        mod->outSingle = value & width_mask(mod->widthBits);
     }
     pthread_mutex_unlock(&g_lock);
     return e;
@@ -614,9 +620,7 @@ EXPORT u32 galletecWriteContinuousStatus(u32 board, u32 m, int waitForIdle, u32 
             if (running) *running = busy;
             break;
         }
-        pthread_mutex_unlock(&g_lock);
-        stub_sleep(0.005);
-        pthread_mutex_lock(&g_lock);
+        sleep_unlocked(0.005);
     }
     pthread_mutex_unlock(&g_lock);
     return E_NONE;

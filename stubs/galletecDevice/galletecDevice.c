@@ -318,7 +318,7 @@ EXPORT u32 galletecGetModuleType(u32 board, u32 module, u32 *moduleType)
     return E_NONE;
 }
 
-/* fills the type-specific info of module m into info (NULL: only its size); returns its size */
+/* fills the type-specific info of module m into info (256 bytes); returns its size, 0 for none */
 static u32 module_info(u32 m, void *info)
 {
     const Module *mod = &g_modules[m];
@@ -326,32 +326,32 @@ static u32 module_info(u32 m, void *info)
     case T_DI: {
         DIModuleInfo i = {sizeof i, 0x40001, mod->widthBits, 0, 1, 4, {0}};
         memcpy(i.FilterTimePicoseconds, g_filters, sizeof g_filters);
-        if (info) memcpy(info, &i, sizeof i);
+        memcpy(info, &i, sizeof i);
         return sizeof i; }
     case T_DO: case T_DIO: {
         DOModuleInfo i = {sizeof i, 0x40000, mod->widthBits, 0, 1};
-        if (info) memcpy(info, &i, sizeof i);
+        memcpy(info, &i, sizeof i);
         return sizeof i; }
     case T_CNTR: {
         CNTRModuleInfo i = {sizeof i, 0x50000, CNTR_TYPE_8254, mod->widthBits, COUNTER_CLOCK_SOURCES};
-        if (info) memcpy(info, &i, sizeof i);
+        memcpy(info, &i, sizeof i);
         return sizeof i; }
     case T_AI: {
         AIModuleInfo i = {sizeof i, 0x60000, AI_CHANNELS, 1, 0, 4, {{0}}};
         memcpy(i.Ranges, g_aiRanges, sizeof g_aiRanges);
-        if (info) memcpy(info, &i, sizeof i);
+        memcpy(info, &i, sizeof i);
         return sizeof i; }
     case T_AO: {
         AOModuleInfo i = {sizeof i, 0xA0000, 1, {g_aoRange}};
-        if (info) memcpy(info, &i, sizeof i);
+        memcpy(info, &i, sizeof i);
         return sizeof i; }
     case T_I2C: {
         I2CModuleInfo i = {sizeof i, 0xE0000, 400000, 1, 1};
-        if (info) memcpy(info, &i, sizeof i);
+        memcpy(info, &i, sizeof i);
         return sizeof i; }
     case T_PWM: {
         PWMModuleInfo i = {sizeof i, 0xF0000, CLOCK_BASE, 2};
-        if (info) memcpy(info, &i, sizeof i);
+        memcpy(info, &i, sizeof i);
         return sizeof i; }
     }
     return 0;
@@ -365,16 +365,13 @@ EXPORT u32 galletecGetModuleInfo(u32 board, u32 module, GeneralModuleInfo *gener
     if (general->Size != sizeof(GeneralModuleInfo) || general->ID != 0x30001)
         return E_STRUCTURE_SIZE_OR_ID_FALSE;
     const Module *mod = &g_modules[module];
-    u32 size = module_info(module, NULL);
+    char buffer[256];
+    u32 size = module_info(module, buffer);
     if (infoSize) *infoSize = size;
-    if (moduleInfo) {
+    if (moduleInfo && size) {
         if (moduleInfoSize < size) return E_BUFFER_TOO_SMALL;
-        if (size) {
-            char buffer[256];
-            module_info(module, buffer);
-            if (((u32 *)moduleInfo)[1] != ((u32 *)buffer)[1]) return E_STRUCTURE_SIZE_OR_ID_FALSE;
-            memcpy(moduleInfo, buffer, size);
-        }
+        if (((u32 *)moduleInfo)[1] != ((u32 *)buffer)[1]) return E_STRUCTURE_SIZE_OR_ID_FALSE;
+        memcpy(moduleInfo, buffer, size);
     }
     utf16_copy(general->ModuleDescription, mod->description, 1024);
     general->ModuleType = mod->type;

@@ -44,7 +44,8 @@ static Irq g_irq[MODULES];
 static pthread_mutex_t g_irqLock = PTHREAD_MUTEX_INITIALIZER;
 static pthread_cond_t g_irqChanged = PTHREAD_COND_INITIALIZER;
 
-u32 galletecReadSingle(u32 board, u32 m, u32 *value);
+static Pattern g_portStatus, g_extint[2];
+static int g_parsedVersion = -1;
 
 /* the module's inputs now: the DI port and its status bits, or the external lines as bits;
  * 0 when they can't be read (the driver is being closed) */
@@ -52,22 +53,26 @@ static int inputs_now(u32 m, u32 *port, u32 *status)
 {
     int di = module_has_type(m, T_DI);
     *port = *status = 0;
-    if (di && galletecReadSingle(0, m, port) != E_NONE) return 0;
-    Pattern p;
-    const char *line;
     pthread_mutex_lock(&g_lock);
-    input_refresh();
-    double t = stub_now();
-    if (di) {
-        pattern_parse(input_line("portstatus", 0), &p);
-        *status = pattern_at(&p, t) & STATUS_BITS;
-    } else {
+    if (di && g_openCount <= 0) { pthread_mutex_unlock(&g_lock); return 0; }
+    parse_inputs();
+    if (g_parsedVersion != g_inputVersion) {
+        g_parsedVersion = g_inputVersion;
+        pattern_parse(input_line("portstatus", 0), &g_portStatus);
+        g_extint[0].count = g_extint[1].count = 0;
+        const char *line;
         for (int n = 0; (line = input_line("extint", n)); n++) {
             char *end;
             long l = strtol(line, &end, 10);
-            if (end != line && l >= 0 && l < 2 && pattern_parse(end, &p) && pattern_at(&p, t))
-                *port |= 1u << l;
+            if (end != line && l >= 0 && l < 2) pattern_parse(end, &g_extint[l]);
         }
+    }
+    double t = stub_now();
+    if (di) {
+        *port = port_value(m, t);
+        *status = pattern_at(&g_portStatus, t) & STATUS_BITS;
+    } else {
+        for (int l = 0; l < 2; l++) if (pattern_at(&g_extint[l], t)) *port |= 1u << l;
     }
     pthread_mutex_unlock(&g_lock);
     return 1;
@@ -191,7 +196,7 @@ EXPORT u32 galletecEnableIRQ(u32 board, u32 m, IRQEnable *en, IrqCallback callba
     if (e) return e;
     if (en->Size != sizeof(IRQEnable) || en->ID != 0x80001 || statusId != 0x90001) return E_STRUCTURE_SIZE_OR_ID_FALSE;
     /* only what the module supports (galletecGetIRQInfo) may be enabled */
-    u32 port = g_modules[m].widthBits >= 32 ? 0xFFFFFFFFu : (1u << g_modules[m].widthBits) - 1;
+    u32 port = width_mask(g_modules[m].widthBits);
     if (module_has_type(m, T_DI)) {
         if (((en->PortBitChangeRisingEdge | en->PortBitChangeFallingEdge | en->PortBitPatternValue) & ~port)
             || ((en->PortStatusError | en->FaultRecovery) & ~STATUS_BITS) || en->ExternalRisingEdge || en->ExternalFallingEdge)

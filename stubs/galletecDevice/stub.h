@@ -71,7 +71,7 @@ typedef struct Module {
     u32 calibration, direction;
     u64 filterPs;
     /* input acquisition */
-    int inRunning, inContinuous, inStopRequest, inEnded;
+    int inRunning, inStopRequest, inEnded;
     double inStart, inSegmentEnd;       /* time of sample 0 of the segment; end (or -1) */
     double inStopTime;                  /* when galletecStop came */
     u64 inTaken, inSegmentTaken, inStopAfter;
@@ -108,9 +108,13 @@ double pattern_next_change(const Pattern *p, double t);
 u32 check_module(u32 board, u32 module, u32 type);
 int module_has_type(u32 module, u32 type);
 
+/* the bits of a port `bits` wide */
+static inline u32 width_mask(u32 bits) { return bits >= 32 ? 0xFFFFFFFFu : (1u << bits) - 1; }
+
 /* the acquisition side (acquire.c) */
+void parse_inputs(void);                /* brings the inputs of the file up to date (under g_lock) */
 double ai_voltage(int channel, double t);
-u32 port_value(u32 module, double t);   /* DI/DIO port bits at time t */
+u32 port_value(u32 module, double t);   /* DI/DIO port bits at time t (after parse_inputs) */
 u32 output_digital(u32 module, double t);
 double clock_rate(u32 module, double nominal);
 extern const Range g_aiRanges[4], g_aoRange;
