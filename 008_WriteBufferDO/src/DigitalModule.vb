@@ -20,6 +20,7 @@ Public Class DigitalModule
     Private ReadOnly _moduleName As String
     Private _numberOfValues As UInteger = 8
     Private _repeatBufferCount As UInteger = GalletecCommon.DefaultRepeatBufferCount
+    Private _desiredOutputFrequency As Double
     Private _actualOutputFrequency As Double
     Private _numberOfValuesWritten As UInteger
     Private _galletecError As UInteger
@@ -35,6 +36,7 @@ Public Class DigitalModule
         _bufferSizeValues = generalInfo.InternalDataBufferSizeValues
         _moduleName = String.Format("{0}, Board {1}, Module {2}, {3}", GalletecCommon.GetModelName(boardName),
                                     boardIndex, moduleIndex, GalletecCommon.GetModuleTypeName(_moduleType))
+        DesiredOutputFrequency = 1000
     End Sub
 
     Public ReadOnly Property BoardIndex As UInteger
@@ -64,10 +66,22 @@ Public Class DigitalModule
         End Get
     End Property
 
-    Public Property DesiredOutputFrequency As Double = 1000
+    ''' <summary>
+    ''' Setting it sets the module's rate, so ActualOutputFrequency (and the output time) follow
+    ''' each frequency entered.
+    ''' </summary>
+    Public Property DesiredOutputFrequency As Double
+        Get
+            Return _desiredOutputFrequency
+        End Get
+        Set(value As Double)
+            _desiredOutputFrequency = value
+            SetOutputFrequency()
+        End Set
+    End Property
 
     ''' <summary>
-    ''' The rate the driver set at the last ConfigureModule; 0 before.
+    ''' The rate the driver set for DesiredOutputFrequency; 0 before.
     ''' </summary>
     Public Property ActualOutputFrequency As Double
         Get
@@ -154,7 +168,7 @@ Public Class DigitalModule
     End Function
 
     ''' <summary>
-    ''' The time one output of the buffer takes at the actual frequency; 0 before ConfigureModule.
+    ''' The time one output of the buffer takes at the actual frequency; 0 while no rate is set.
     ''' </summary>
     Public Function GetSecondsToWait() As Double
         If _actualOutputFrequency > 0 Then
@@ -168,15 +182,26 @@ Public Class DigitalModule
     ''' output. False on a driver error.
     ''' </summary>
     Public Function ConfigureModule() As Boolean
-        Dim actualFrequency As Double
-        If Not Succeeded("galletecSetFrequency", GalletecDriver.galletecSetFrequency(_boardIndex, _moduleIndex, DesiredOutputFrequency, actualFrequency)) Then
+        If Not SetOutputFrequency() Then
             Return False
         End If
-        ActualOutputFrequency = actualFrequency
 
         If _moduleType = GalletecConstants.GALLETEC_MODULE_TYPE_DIO Then
             Return Succeeded("galletecDIOSetDirection", GalletecDriver.galletecDIOSetDirection(_boardIndex, _moduleIndex, GalletecConstants.GALLETEC_DIO_OUTPUT))
         End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Sets the module's rate to DesiredOutputFrequency and ActualOutputFrequency to the rate the
+    ''' driver gives back. False on a driver error.
+    ''' </summary>
+    Private Function SetOutputFrequency() As Boolean
+        Dim actualFrequency As Double
+        If Not Succeeded("galletecSetFrequency", GalletecDriver.galletecSetFrequency(_boardIndex, _moduleIndex, _desiredOutputFrequency, actualFrequency)) Then
+            Return False
+        End If
+        ActualOutputFrequency = actualFrequency
         Return True
     End Function
 

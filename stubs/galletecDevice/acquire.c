@@ -88,7 +88,7 @@ u32 output_digital(u32 m, double t)
     const Module *mod = &g_modules[m];
     if (!mod->outActive) return mod->outSingle;
     if (mod->outStopped && t > mod->outStopTime) t = mod->outStopTime;
-    double k = floor((t - mod->outStart) * mod->rate);
+    double k = floor((t - mod->outStart) * mod->outRate);
     if (k < 0) return mod->outSingle;
     u64 index = (u64)k;
     if (mod->outRepeat && index >= (u64)mod->outCount * mod->outRepeat) index = (u64)mod->outCount * mod->outRepeat - 1;
@@ -552,7 +552,7 @@ static u32 check_output(u32 board, u32 m)
 static int output_running(const Module *mod, double now)
 {
     if (!mod->outActive || mod->outStopped) return 0;
-    return mod->outRepeat == 0 || now < mod->outStart + (double)mod->outCount * mod->outRepeat / mod->rate;
+    return mod->outRepeat == 0 || now < mod->outStart + (double)mod->outCount * mod->outRepeat / mod->outRate;
 }
 
 EXPORT u32 galletecWriteSingle(u32 board, u32 m, u32 value)
@@ -591,6 +591,7 @@ EXPORT u32 galletecWriteBuffer(u32 board, u32 m, u32 n, const u32 *values, u32 r
         mod->outCount = n;
         mod->outRepeat = repeat;
         mod->outStart = now;
+        mod->outRate = mod->rate;
         mod->outActive = 1;
         mod->outStopped = 0;
         if (written) *written = n;
@@ -611,7 +612,7 @@ EXPORT u32 galletecWriteContinuousStatus(u32 board, u32 m, int waitForIdle, u32 
         if (!waitForIdle || !busy) {
             u64 remaining = 0;
             if (busy) {
-                double left = mod->outRepeat ? (double)mod->outCount * mod->outRepeat - (now - mod->outStart) * mod->rate
+                double left = mod->outRepeat ? (double)mod->outCount * mod->outRepeat - (now - mod->outStart) * mod->outRate
                                              : mod->outCount;
                 remaining = left > 0 ? (u64)left : 0;
             }

@@ -79,7 +79,8 @@ typedef struct Module {
     int inWaitingTrigger;
     /* output */
     u32 *outValues, outCount, outRepeat, outSingle;
-    double outStart, outStopTime; int outActive, outStopped;
+    double outStart, outStopTime, outRate;  /* outRate: the rate the buffer was written with */
+    int outActive, outStopped;
     /* AI */
     int aiChannel, aiRange, aiListCount;
     int aiList[8][2];                   /* channel, range in ascending channel order */

@@ -76,6 +76,16 @@ Public Class WriteBufferDOTests
     End Sub
 
     <Fact>
+    Public Sub EachFrequencyEnteredSetsTheActualFrequencyAndOutputTimeBeforeStart()
+        Dim m = _locator.DigitalModules(1)
+        Assert.Equal(1000.0, m.ActualOutputFrequency)
+        m.NumberOfValues = 16
+        m.DesiredOutputFrequency = 99.9
+        Assert.Equal(10000000.0 / 100100, m.ActualOutputFrequency)
+        Assert.Equal(16 * 100100 / 10000000.0, m.GetSecondsToWait(), 9)
+    End Sub
+
+    <Fact>
     Public Sub StopEndsTheOutputAndResetSetsTheDioBackToInput()
         Dim doModule = Configured(0, 1000)
         doModule.RepeatBufferCount = 1000

@@ -174,7 +174,9 @@ namespace WriteBufferAO.Tests
             module.GetStatus(out running);
             Assert.False(running);
 
-            // Repeat 0 runs until Stop; the output then holds its last value.
+            // At a lower rate after the output ended: repeat 0 runs until Stop; the output then
+            // holds its last value.
+            Assert.Equal(0u, module.SetFrequency(10.0));
             Assert.Equal(0u, module.WriteBuffer(new[] { range.PhysicalToDigital(-4.0) }, 0));
             Thread.Sleep(200);
             module.GetStatus(out running);
