@@ -500,8 +500,9 @@ Public Class FormMain
     Private Sub BtnStartStop_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnStartStop.Click
         If _selectedAiModule IsNot Nothing Then
             If _selectedAiModule.ModuleIsBusy Then
-                ' module is running and flag tells it to cancel operation and stop
-                _selectedAiModule.CancelAcquisition()
+                ' module is running: cancel the operation and stop the module, which also ends a
+                ' read or trigger wait pending in the driver
+                _selectedAiModule.StopAcquisition()
             Else
                 ' reset module
                 ClearDisplayedValues()

@@ -150,6 +150,30 @@ Public Class AIReadContinuousTests
     End Sub
 
     <Fact>
+    Public Sub StopEndsAPendingStartTriggerWaitAtOnce()
+        File.WriteAllText(_input, "ai 0 2.5" & vbLf)
+        Using form As New FormMain()
+            form.Show()
+            DirectCast(form.Controls.Find("chkBoxTriggerStartRisingEdge0", True).Single(), CheckBox).Checked = True
+            Dim startStop = DirectCast(form.Controls.Find("btnStartStop", True).Single(), Button)
+            Dim status = form.Controls.Find("lblAcquisitionStatus", True).Single()
+            startStop.PerformClick()
+            Dim deadline = DateTime.Now.AddSeconds(5)
+            While status.Text <> "Waiting for start trigger..." AndAlso DateTime.Now < deadline
+                Application.DoEvents()
+            End While
+            Assert.Equal("Waiting for start trigger...", status.Text)
+            startStop.PerformClick()
+            deadline = DateTime.Now.AddSeconds(2)
+            While startStop.Text <> "Start" AndAlso DateTime.Now < deadline
+                Application.DoEvents()
+            End While
+            Assert.Equal("Start", startStop.Text)
+            form.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ResetStopAndCloseAsTheFormDoes()
         Dim aiModule = ChosenModule()
         Assert.Equal(0UI, aiModule.ResetModule())
