@@ -9,7 +9,7 @@ namespace PinAssignment
     /// </summary>
     public class DejaVuFontResolver : IFontResolver
     {
-        private const string FontFolder = "/usr/share/fonts/truetype/dejavu/";
+        public const string FontFolder = "/usr/share/fonts/truetype/dejavu/";
 
         public FontResolverInfo ResolveTypeface(string familyName, bool isBold, bool isItalic)
         {

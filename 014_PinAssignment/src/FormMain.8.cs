@@ -238,8 +238,13 @@ namespace PinAssignment
             node618.Nodes.Add(node);
         }
 
+        /// <summary>
+        /// A click on a node's +/- glyph selects no node by itself: the clicked node is made the
+        /// selected one, so the menu's pin and export commands act on the connector shown.
+        /// </summary>
         private void TvConnectors_NodeMouseClick(object sender, TreeNodeMouseClickEventArgs e)
         {
+            tvConnectors.SelectedNode = e.Node;
             SelectTabPage(e.Node);
         }
 

@@ -385,11 +385,15 @@ namespace PinAssignment
         #region Ctor
 
         /// <summary>
-        /// Under Mono PdfSharp draws text only through a font resolver, set before the first XFont.
+        /// Under Mono PdfSharp draws text only through a font resolver, set before the first XFont;
+        /// only where Debian's DejaVu fonts are (elsewhere PdfSharp finds the system's fonts).
         /// </summary>
         static FormMain()
         {
-            PdfSharp.Fonts.GlobalFontSettings.FontResolver = new DejaVuFontResolver();
+            if (System.IO.Directory.Exists(DejaVuFontResolver.FontFolder))
+            {
+                PdfSharp.Fonts.GlobalFontSettings.FontResolver = new DejaVuFontResolver();
+            }
         }
 
         /// <summary>

@@ -114,6 +114,17 @@ namespace PinAssignment.Tests
         }
 
         [Fact]
+        public void SelectAllActsOnTheClickedConnectorEvenWhenAnotherNodeIsSelected()
+        {
+            TreeView tree = Get<TreeView>("tvConnectors");
+            tree.SelectedNode = tree.Nodes.Cast<TreeNode>().Single(n => n.Text == "GALLETEC-412");
+            // A click on the glyph of GALLETEC-250's HDMI node.
+            Choose("GALLETEC-250 series", 1);
+            Call("SelectallToolStripMenuItem_Click", null, EventArgs.Empty);
+            Assert.All(Pins(Get<ListView>("listViewGalletec250Hdmi")), pin => Assert.Equal(1, pin.PinValue));
+        }
+
+        [Fact]
         public void AColumnClickSortsInNaturalOrderAndASecondReverses()
         {
             Choose("GALLETEC-342", 0);
