@@ -83,13 +83,5 @@ namespace WriteBufferAO.Models
         {
             return GalletecDriver.galletecStop(BoardIndex, ModuleIndex);
         }
-
-        /// <summary>
-        /// Ends any output and sets the output to 0.
-        /// </summary>
-        public uint Reset()
-        {
-            return GalletecDriver.galletecResetModule(BoardIndex, ModuleIndex);
-        }
     }
 }

@@ -67,7 +67,6 @@ namespace WriteBufferAO.ViewModels
 
             StartCommand = new RelayCommand(StartExecute, CanStartExecute);
             StopCommand = new RelayCommand(obj => StopModule(), obj => !_isIdle);
-            ResetCommand = new RelayCommand(ResetExecute, obj => _isIdle);
 
             _statusTimer = new DispatcherTimer { Interval = TimeSpan.FromMilliseconds(200) };
             _statusTimer.Tick += (sender, e) => CheckModuleStatus();
@@ -75,7 +74,6 @@ namespace WriteBufferAO.ViewModels
 
         public RelayCommand StartCommand { get; }
         public RelayCommand StopCommand { get; }
-        public RelayCommand ResetCommand { get; }
 
         public ObservableCollection<SignalViewModel> SignalViewModels { get; } = new ObservableCollection<SignalViewModel>();
         public ArbitrarySignalViewModel ArbitrarySignalViewModel { get; }
@@ -149,7 +147,6 @@ namespace WriteBufferAO.ViewModels
                 RaisePropertyChanged(nameof(StatusText));
                 StartCommand.RaiseCanExecuteChanged();
                 StopCommand.RaiseCanExecuteChanged();
-                ResetCommand.RaiseCanExecuteChanged();
             }
         }
 
@@ -242,12 +239,6 @@ namespace WriteBufferAO.ViewModels
             IsIdle = true;
             Messenger.Default.Send(new ModuleStatusMessage(this, true), GalletecCommon.MessengerContextStatus);
             SendInfo($"{Name}: output ended");
-        }
-
-        private void ResetExecute(object obj)
-        {
-            uint rc = _module.Reset();
-            SendInfo(rc == 0 ? $"{Name}: module reset" : FunctionErrorText("galletecResetModule", rc));
         }
 
         private void Generator_PropertyChanged(object sender, PropertyChangedEventArgs e)
