@@ -61,6 +61,13 @@ Public Class AIReadContinuousTests
         Return events
     End Function
 
+    ''' <summary>Lets the form handle its messages until the condition holds or the deadline passes.</summary>
+    Private Shared Sub RunFormUntil(condition As Func(Of Boolean), deadline As DateTime)
+        While Not condition() AndAlso DateTime.Now < deadline
+            Application.DoEvents()
+        End While
+    End Sub
+
     <Fact>
     Public Sub ScanListsTheModuleWithItsRangesAndTrigger()
         Dim aiModule = Assert.Single(_modules)
@@ -127,13 +134,9 @@ Public Class AIReadContinuousTests
             form.Controls.Find("textBoxSampleFrequency", True).Single().Text = "1000"
             startStop.PerformClick()
             Dim deadline = DateTime.Now.AddSeconds(10)
-            While (chart.Series.Count = 0 OrElse chart.Series(0).Points.Count = 0) AndAlso DateTime.Now < deadline
-                Application.DoEvents()
-            End While
+            RunFormUntil(Function() chart.Series.Count > 0 AndAlso chart.Series(0).Points.Count > 0, deadline)
             startStop.PerformClick()
-            While startStop.Text <> "Start" AndAlso DateTime.Now < deadline
-                Application.DoEvents()
-            End While
+            RunFormUntil(Function() startStop.Text = "Start", deadline)
             Assert.Equal("Start", startStop.Text)
             Assert.Equal(2.5, chart.Series(0).Points(0).YValues(0), 3)
 
@@ -158,16 +161,10 @@ Public Class AIReadContinuousTests
             Dim startStop = DirectCast(form.Controls.Find("btnStartStop", True).Single(), Button)
             Dim status = form.Controls.Find("lblAcquisitionStatus", True).Single()
             startStop.PerformClick()
-            Dim deadline = DateTime.Now.AddSeconds(5)
-            While status.Text <> "Waiting for start trigger..." AndAlso DateTime.Now < deadline
-                Application.DoEvents()
-            End While
+            RunFormUntil(Function() status.Text = "Waiting for start trigger...", DateTime.Now.AddSeconds(5))
             Assert.Equal("Waiting for start trigger...", status.Text)
             startStop.PerformClick()
-            deadline = DateTime.Now.AddSeconds(2)
-            While startStop.Text <> "Start" AndAlso DateTime.Now < deadline
-                Application.DoEvents()
-            End While
+            RunFormUntil(Function() startStop.Text = "Start", DateTime.Now.AddSeconds(2))
             Assert.Equal("Start", startStop.Text)
             form.Close()
         End Using
