@@ -149,7 +149,7 @@ namespace PinAssignment
             int p;
 
             // Group: Port B
-            pinGroup = new PinGroup("Port B", "Digital Input/Output", GroupType.Input, 8);
+            pinGroup = new PinGroup("Port B", "Digital Input/Output", GroupType.InOut, 8);
             pinGroup.ActiveColor = Color.DarkBlue;
             pinGroup.InactiveColor = Color.PaleTurquoise;
             vhdciConnector.PinGroups.Add(pinGroup);
