@@ -77,8 +77,8 @@ namespace PinAssignment
 
                 // Now we iterate over the shortest list until we successfully compare one of them
                 int sizeIterable = excursionX.Count;
-                // Only the common prefix of the two element lists is compared, so "A1" and "A1B"
-                // end up equal and keep no defined order between them.
+                // When the common prefix of the two element lists matches, the shorter list sorts
+                // first, so "A1" comes before "A1B".
                 if (excursionY.Count < sizeIterable)
                 {
                     sizeIterable = excursionY.Count;
@@ -103,6 +103,10 @@ namespace PinAssignment
                         {
                             break;
                         }
+                    }
+                    if (compareResult == 0)
+                    {
+                        compareResult = excursionX.Count.CompareTo(excursionY.Count);
                     }
                 }
             }
