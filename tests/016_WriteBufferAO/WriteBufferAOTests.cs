@@ -22,6 +22,8 @@ namespace WriteBufferAO.Tests
         private const uint AiModule = 7;
         private readonly BoardLocator _locator;
         private readonly List<string> _log = new List<string>();
+        private readonly List<string> _info = new List<string>();
+        private readonly ManualResetEventSlim _read = new ManualResetEventSlim();
 
         public WriteBufferAOTests()
         {
@@ -35,6 +37,7 @@ namespace WriteBufferAO.Tests
         public void Dispose()
         {
             _locator.CloseGalletecDriver();
+            Messenger.Default.Unregister(this, GalletecCommon.MessengerContextInfo);
         }
 
         private static double ReadBackVolts()
@@ -128,32 +131,58 @@ namespace WriteBufferAO.Tests
             public string BrowseFileDialog(string defaultPath, string filter) => Path;
         }
 
+        /// <summary>
+        /// The CSV panel's view model on the file that the browse dialog gives: its info messages,
+        /// without their time, go into _info, and _read is set when a read has ended.
+        /// </summary>
+        private ArbitrarySignalViewModel CsvPanel(string csv)
+        {
+            Messenger.Default.Register<InfoMessage>(this, m => _info.Add(m.InfoText.Substring(15)), GalletecCommon.MessengerContextInfo);
+            var arbitrary = new ArbitrarySignalViewModel(new FileDialog { Path = csv });
+            arbitrary.PropertyChanged += (s, e) =>
+            {
+                if (e.PropertyName == nameof(ArbitrarySignalViewModel.IsGeneratorInputValid) && arbitrary.IsCsvReadingIdle)
+                    _read.Set();
+            };
+            return arbitrary;
+        }
+
         [Fact]
         public void CsvColumnIsReadAsTheArbitraryValues()
         {
             string csv = Path.Combine(Path.GetTempPath(), "writebufferao-tests.csv");
             File.WriteAllText(csv, $"time;volts\n0;{1.5}\n1;{-2.25}\nbroken line\n2;{7}\n");
-            var info = new List<string>();
-            var recipient = new object();
-            Messenger.Default.Register<InfoMessage>(recipient, m => info.Add(m.InfoText.Substring(15)), GalletecCommon.MessengerContextInfo);
-            var read = new ManualResetEventSlim();
-            var arbitrary = new ArbitrarySignalViewModel(new FileDialog { Path = csv });
-            arbitrary.PropertyChanged += (s, e) =>
-            {
-                if (e.PropertyName == nameof(ArbitrarySignalViewModel.IsGeneratorInputValid) && arbitrary.IsCsvReadingIdle)
-                    read.Set();
-            };
+            var arbitrary = CsvPanel(csv);
 
             arbitrary.BrowseCsvFileCommand.Execute(null);
             Assert.Equal(new[] { "time", "volts" }, arbitrary.CsvColumnsHeaders.Select(h => h.ColumnName));
             arbitrary.SelectedCsvColumnHeader = arbitrary.CsvColumnsHeaders[1];
             arbitrary.ReadCsvFileCommand.Execute(null);
 
-            Assert.True(read.Wait(5000));
-            Messenger.Default.Unregister(recipient, GalletecCommon.MessengerContextInfo);
+            Assert.True(_read.Wait(5000));
             Assert.True(arbitrary.IsGeneratorInputValid);
             Assert.Equal(new[] { 1.5, -2.25, 7.0 }, arbitrary.ArbitraryValues);
-            Assert.Equal(new[] { "Start reading CSV file: column: volts", "Reading CSV file: skipping line number: 3" }, info);
+            Assert.Equal(new[] { "Start reading CSV file: column: volts", "Reading CSV file: skipping line number: 3" }, _info);
+        }
+
+        [Fact]
+        public void AnEmptyOrVanishedCsvFileIsReportedInsteadOfEndingTheProgram()
+        {
+            string csv = Path.Combine(Path.GetTempPath(), "writebufferao-tests-empty.csv");
+            File.WriteAllText(csv, "");
+            var arbitrary = CsvPanel(csv);
+
+            // An empty file has one nameless column.
+            arbitrary.BrowseCsvFileCommand.Execute(null);
+            Assert.Equal(new[] { "" }, arbitrary.CsvColumnsHeaders.Select(h => h.ColumnName));
+
+            // The file is gone when Read is clicked, and when it is chosen again.
+            File.Delete(csv);
+            arbitrary.ReadCsvFileCommand.Execute(null);
+            Assert.True(_read.Wait(5000));
+            arbitrary.BrowseCsvFileCommand.Execute(null);
+            Assert.True(arbitrary.IsCsvReadingIdle);
+            Assert.Equal(2, _info.Count(i => i.StartsWith("Reading CSV file failed: ")));
         }
 
         [Fact]

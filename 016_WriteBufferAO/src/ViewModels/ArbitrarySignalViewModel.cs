@@ -74,7 +74,7 @@ namespace WriteBufferAO.ViewModels
 
         private bool CanBrowseCsvFileExecute(object obj)
         {
-            return true;
+            return _isCsvReadingIdle;
         }
 
         private void BrowseCsvFileExecute(object obj)
@@ -84,7 +84,14 @@ namespace WriteBufferAO.ViewModels
 
             CsvFileName = fileName;
 
-            ReadCsvHeadLine(fileName);
+            try
+            {
+                ReadCsvHeadLine(fileName);
+            }
+            catch (Exception ex)
+            {
+                Messenger.Default.Send(new InfoMessage($"Reading CSV file failed: {ex.Message}"), GalletecCommon.MessengerContextInfo);
+            }
         }
 
         /// <summary>
@@ -107,7 +114,7 @@ namespace WriteBufferAO.ViewModels
             {
                 // Split always returns at least one element, so at least one column header is
                 // created and selected.
-                columnsHeads = sr.ReadLine().Split(_valueSeparator);
+                columnsHeads = (sr.ReadLine() ?? string.Empty).Split(_valueSeparator);
             }
 
             for (int i = 0; i < columnsHeads.Length; i++)
@@ -210,6 +217,7 @@ namespace WriteBufferAO.ViewModels
                     RaisePropertyChanged(nameof(IsCsvReadingIdle));
 
                     ReadCsvFileCommand.RaiseCanExecuteChanged();
+                    BrowseCsvFileCommand.RaiseCanExecuteChanged();
                 }
             }
         }
@@ -221,8 +229,8 @@ namespace WriteBufferAO.ViewModels
 
         /// <summary>
         /// Clears the old values, blocks a second read while this one runs, and reads on a worker
-        /// thread. The finally block restores idle and shows the final count even if reading
-        /// throws.
+        /// thread. A failed read is reported in the info text; the finally block restores idle and
+        /// shows the final count.
         /// </summary>
         private async void ReadCsvFileExecute(object obj)
         {
@@ -231,8 +239,8 @@ namespace WriteBufferAO.ViewModels
                 InitArbitraryValues();
                 NumValuesReadFromFile = _arbitraryValues.Count;
 
-                // This makes CanReadCsvFileExecute false, so no second read can start while this
-                // one fills the same list.
+                // This makes CanReadCsvFileExecute and CanBrowseCsvFileExecute false, so no second
+                // read or new file can start while this one fills the same list.
                 IsCsvReadingIdle = false;
 
                 // Progress is created here on the UI thread, so its Report callbacks are posted
@@ -241,6 +249,10 @@ namespace WriteBufferAO.ViewModels
                 var task = ReadCsvFileAsync(progress);
 
                 await task;
+            }
+            catch (Exception ex)
+            {
+                Messenger.Default.Send(new InfoMessage($"Reading CSV file failed: {ex.Message}"), GalletecCommon.MessengerContextInfo);
             }
             finally
             {
