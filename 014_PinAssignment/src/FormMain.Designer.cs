@@ -1602,7 +1602,7 @@ namespace PinAssignment
 			this.listViewGalletec344Mcv3.UseCompatibleStateImageBehavior = false;
 			this.listViewGalletec344Mcv3.View = System.Windows.Forms.View.Details;
 			this.listViewGalletec344Mcv3.ColumnClick += new System.Windows.Forms.ColumnClickEventHandler(this.ListView_ColumnClick);
-			this.listViewGalletec344Mcv3.ItemChecked += new System.Windows.Forms.ItemCheckedEventHandler(this.ListViewGalletec334McvSt1_ItemChecked);
+			this.listViewGalletec344Mcv3.ItemChecked += new System.Windows.Forms.ItemCheckedEventHandler(this.ListViewGalletec344Mcv3_ItemChecked);
 			this.columnHeader52.Text = "Pin name";
 			this.columnHeader52.Width = 80;
 			this.columnHeader53.Text = "Pin number";

@@ -279,8 +279,7 @@ namespace PinAssignment
         private void ShowTitle(IConnector connector)
         {
             // The title joins board, connector name and designator with ", ".
-            string title = connector.BoardName + ", " + connector.ConnectorName + ", " + connector.Designator;
-            lblTitle.Text = title;
+            lblTitle.Text = connector.BoardName + ", " + connector.ConnectorName + ", " + connector.Designator;
         }
 
         private void ShowRemarks(IConnector connector)
@@ -415,8 +414,7 @@ namespace PinAssignment
             stringFormat.Alignment = XStringAlignment.Far;
             // The footer date uses local time as year-month-day, so the sheet shows the day it was
             // exported.
-            DateTime time = DateTime.Now; 
-            gfx.DrawString(time.ToString("yyyy-MM-dd"), footerFont, XBrushes.Black, rect, stringFormat);
+            gfx.DrawString(DateTime.Now.ToString("yyyy-MM-dd"), footerFont, XBrushes.Black, rect, stringFormat);
         }
 
         /// <summary>
@@ -427,7 +425,7 @@ namespace PinAssignment
         {
             foreach (ListViewItem item in listView.Items)
             {
-                item.Checked = pinValue == 1;
+                item.Checked = pinValue == _pinValueOn;
             }
         }
 
@@ -437,7 +435,7 @@ namespace PinAssignment
         /// </summary>
         private void UpdateConnectorPin(Control connector, IConnectorPin pin, bool isChecked)
         {
-            pin.PinValue = isChecked ? 1 : 0;
+            pin.PinValue = isChecked ? _pinValueOn : _pinValueOff;
             connector.Invalidate();
         }
 
@@ -624,7 +622,7 @@ namespace PinAssignment
         }
 
 
-        private void ListViewGalletec334McvSt1_ItemChecked(object sender, ItemCheckedEventArgs e)
+        private void ListViewGalletec344Mcv3_ItemChecked(object sender, ItemCheckedEventArgs e)
         {
             UpdateConnectorPin(galletec344Mcv3Connector, (IConnectorPin)e.Item.Tag, e.Item.Checked);
         }
@@ -678,13 +676,13 @@ namespace PinAssignment
         private void ClearPinsToolStripMenuItem_Click(object sender, EventArgs e)
         {
             // 0 clears every pin highlight.
-            UpdateConnectorAndListView(0);
+            UpdateConnectorAndListView(_pinValueOff);
         }
 
         private void SelectallToolStripMenuItem_Click(object sender, EventArgs e)
         {
             // 1 marks every pin.
-            UpdateConnectorAndListView(1);
+            UpdateConnectorAndListView(_pinValueOn);
         }
     }
 }

@@ -68,20 +68,20 @@ namespace PinAssignment
                 // the first element from each string and compare them. If they are equal (result = 0), it will move on to 
                 // the next element. Doing this allows a numeric comparison to take place without encountering an error if the
                 // number is not a pure integer.
-                List<string> excursionX = new List<string>();
-                List<string> excursionY = new List<string>();
+                List<string> elementsX = new List<string>();
+                List<string> elementsY = new List<string>();
                 // For example "A12" splits into {"A", "12"} and "A9" into {"A", "9"}, so the
                 // second pair compares as 12 against 9 and "A9" sorts before "A12".
-                excursionX = SplitTextAtNumber(listviewX.SubItems[ColumnToSort].Text);
-                excursionY = SplitTextAtNumber(listviewY.SubItems[ColumnToSort].Text);
+                elementsX = SplitTextAtNumber(listviewX.SubItems[ColumnToSort].Text);
+                elementsY = SplitTextAtNumber(listviewY.SubItems[ColumnToSort].Text);
 
                 // Now we iterate over the shortest list until we successfully compare one of them
-                int sizeIterable = excursionX.Count;
+                int sizeIterable = elementsX.Count;
                 // When the common prefix of the two element lists matches, the shorter list sorts
                 // first, so "A1" comes before "A1B".
-                if (excursionY.Count < sizeIterable)
+                if (elementsY.Count < sizeIterable)
                 {
-                    sizeIterable = excursionY.Count;
+                    sizeIterable = elementsY.Count;
                 }
 
                 compareResult = 0;
@@ -98,7 +98,7 @@ namespace PinAssignment
                     {
                         // The first unequal element decides the result; if every compared element
                         // matches, compareResult keeps the 0 from the last pass.
-                        compareResult = CompareAlphaNumeric(excursionX[i], excursionY[i]);
+                        compareResult = CompareAlphaNumeric(elementsX[i], elementsY[i]);
                         if (compareResult != 0)
                         {
                             break;
@@ -106,7 +106,7 @@ namespace PinAssignment
                     }
                     if (compareResult == 0)
                     {
-                        compareResult = excursionX.Count.CompareTo(excursionY.Count);
+                        compareResult = elementsX.Count.CompareTo(elementsY.Count);
                     }
                 }
             }
@@ -192,10 +192,10 @@ namespace PinAssignment
         {
             List<string> sList = new List<string>();
             string pendingString = "";
-            // frozen is true while a run of non-digits is being collected and false while a run of
-            // digits is being collected; it starts false, so leading text does not add an empty
+            // inTextRun is true while a run of non-digits is being collected and false while a run
+            // of digits is being collected; it starts false, so leading text does not add an empty
             // element.
-            bool frozen = false;
+            bool inTextRun = false;
             for (int i = 0; i < s.Length; i++)
             {
                 char c = s[i];
@@ -203,7 +203,7 @@ namespace PinAssignment
                 // Int32.TryParse rejects them, so a run of such digits is later compared as text.
                 if (Char.IsDigit(c))
                 {
-                    if (frozen)
+                    if (inTextRun)
                     {
                         // Digit directly follows a string. Save string to list and restart.
                         // Do not add empty strings
@@ -212,7 +212,7 @@ namespace PinAssignment
                             sList.Add(pendingString);
                         }
                         pendingString = "";
-                        frozen = false;
+                        inTextRun = false;
                     }
                     // Digits are only appended here, so a sign or decimal point always lands in
                     // its own text element and every number element is an unsigned whole number.
@@ -220,7 +220,7 @@ namespace PinAssignment
                 }
                 else
                 {
-                    if (!frozen)
+                    if (!inTextRun)
                     {
                         // Text directly follows a number. Save number to list and restart.
                         // Do not add empty strings
@@ -229,7 +229,7 @@ namespace PinAssignment
                             sList.Add(pendingString);
                         }
                         pendingString = "";
-                        frozen = true;
+                        inTextRun = true;
                     }
                     pendingString += c;
                 }
