@@ -246,9 +246,7 @@ namespace WriteBufferAO.ViewModels
                 // Progress is created here on the UI thread, so its Report callbacks are posted
                 // back to that thread.
                 var progress = new Progress<int>(UpdateValuesRead);
-                var task = ReadCsvFileAsync(progress);
-
-                await task;
+                await ReadCsvFileAsync(progress);
             }
             catch (Exception ex)
             {

@@ -72,11 +72,11 @@ namespace CYNOTEC.Controls
         private readonly PinGroup _group;
         private Color? _color, _darkColor;
 
-        public ConnectorPin(string label, string description, string remark, PinGroup group)
+        public ConnectorPin(string label, string pinName, string pinDescription, PinGroup group)
         {
             DisplayPinNr = label;
-            PinName = description;
-            PinDescription = remark;
+            PinName = pinName;
+            PinDescription = pinDescription;
             _group = group;
         }
 
