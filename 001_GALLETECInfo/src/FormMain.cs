@@ -80,11 +80,11 @@ namespace GALLETECInfo
       uint galletecGetSystemInfoRetval = GalletecDriver.galletecGetSystemInfo(ref galletecSystemInfo);
       if (galletecGetSystemInfoRetval == 0) 
       {
-        TreeNode version = new TreeNode("Library version: " + GalletecCommon.FormatVersion(galletecSystemInfo.DLLVersion));
-        parentTreeNode.Nodes.Add(version);
+        TreeNode infoTreeNode = new TreeNode("Library version: " + GalletecCommon.FormatVersion(galletecSystemInfo.DLLVersion));
+        parentTreeNode.Nodes.Add(infoTreeNode);
 
-        version = new TreeNode(String.Format("Number of boards: {0}", galletecSystemInfo.NumberOfBoards));
-        parentTreeNode.Nodes.Add(version);
+        infoTreeNode = new TreeNode(String.Format("Number of boards: {0}", galletecSystemInfo.NumberOfBoards));
+        parentTreeNode.Nodes.Add(infoTreeNode);
         GetBoardInfo(galletecSystemInfo.NumberOfBoards, parentTreeNode);
       } 
       else 
@@ -147,7 +147,7 @@ namespace GALLETECInfo
           if (boardInfo.TTLVoltageLevel > 0) 
           {
             AddTTLVoltageLevels(boardNode, boardInfo.TTLVoltageLevel);
-            AddCurrentTTLVoltageLevel(Convert.ToUInt32(boardIndex), boardNode);
+            AddCurrentTTLVoltageLevel(boardIndex, boardNode);
           }
 
           infoNode = new TreeNode("Bus type: " + GalletecCommon.GetBusTypeName(boardInfo.BusType));
@@ -157,7 +157,7 @@ namespace GALLETECInfo
           // function nodes.
           if (boardInfo.BusType == GalletecDriver.GALLETEC_BUS_TYPE_PCI) 
           {
-            AddBoardPCIInfo(Convert.ToUInt32(boardIndex), infoNode);
+            AddBoardPCIInfo(boardIndex, infoNode);
           }
 
           infoNode = new TreeNode("Installed location: " + (boardInfo.Remote ? "Remote" : "Local"));
@@ -172,7 +172,7 @@ namespace GALLETECInfo
 
           infoNode = new TreeNode(String.Format("Number of modules: {0}", boardInfo.NumberOfModules));
           boardNode.Nodes.Add(infoNode);
-          GetModuleInfo(Convert.ToUInt32(boardIndex), boardInfo.NumberOfModules, boardNode);
+          GetModuleInfo(boardIndex, boardInfo.NumberOfModules, boardNode);
         } else {
           TreeNode errorNode = new TreeNode(String.Format("Board {0} - ", boardIndex) + FormatErrorText("galletecGetBoardInfo", galletecGetBoardInfoRetval));
           parentTreeNode.Nodes.Add(errorNode);
@@ -543,7 +543,7 @@ namespace GALLETECInfo
     /// </summary>
     private void AddInterruptInfo(uint boardIndex, uint moduleIndex, TreeNode parentNode)
     {
-      TreeNode moduleNode = null;
+      TreeNode infoTreeNode = null;
       GalletecDriver.ADQIRQInfo irqInfo = new GalletecDriver.ADQIRQInfo(GalletecDriver.GALLETEC_IRQ_INFO_ALLOC_SIZE);
       uint retval = GalletecDriver.galletecGetIRQInfo(boardIndex, moduleIndex, ref irqInfo);
       if (retval == 0) 
@@ -551,29 +551,29 @@ namespace GALLETECInfo
         TreeNode irqInfoTreeNode = new TreeNode("Interrupt info");
         parentNode.Nodes.Add(irqInfoTreeNode);
 
-        moduleNode = new TreeNode(String.Format("Description: {0}",
+        infoTreeNode = new TreeNode(String.Format("Description: {0}",
                                                     irqInfo.IRQDescription));
-        irqInfoTreeNode.Nodes.Add(moduleNode);
+        irqInfoTreeNode.Nodes.Add(infoTreeNode);
 
-        moduleNode = new TreeNode(String.Format("Supports bit change: {0}",
+        infoTreeNode = new TreeNode(String.Format("Supports bit change: {0}",
                                                     irqInfo.SupportsBitChange));
-        irqInfoTreeNode.Nodes.Add(moduleNode);
+        irqInfoTreeNode.Nodes.Add(infoTreeNode);
 
-        moduleNode = new TreeNode(String.Format("Supports bit pattern compare: {0}",
+        infoTreeNode = new TreeNode(String.Format("Supports bit pattern compare: {0}",
                                                      irqInfo.SupportsBitPatternCompare));
-        irqInfoTreeNode.Nodes.Add(moduleNode);
+        irqInfoTreeNode.Nodes.Add(infoTreeNode);
 
-        moduleNode = new TreeNode(String.Format("Port status error: 0x{0:X8}",
+        infoTreeNode = new TreeNode(String.Format("Port status error: 0x{0:X8}",
                                                   irqInfo.SupportsPortStatusError));
-        irqInfoTreeNode.Nodes.Add(moduleNode);
+        irqInfoTreeNode.Nodes.Add(infoTreeNode);
 
-        moduleNode = new TreeNode(String.Format("Fault recovery: 0x{0:X8}",
+        infoTreeNode = new TreeNode(String.Format("Fault recovery: 0x{0:X8}",
                                                      irqInfo.SupportsFaultRecovery));
-        irqInfoTreeNode.Nodes.Add(moduleNode);
+        irqInfoTreeNode.Nodes.Add(infoTreeNode);
 
-        moduleNode = new TreeNode(String.Format("External interrupt: 0x{0:X8}",
+        infoTreeNode = new TreeNode(String.Format("External interrupt: 0x{0:X8}",
                                                   irqInfo.SupportsExternal));
-        irqInfoTreeNode.Nodes.Add(moduleNode);
+        irqInfoTreeNode.Nodes.Add(infoTreeNode);
       } else {
         AddFunctionErrorTreeNode(parentNode, "galletecGetIRQInfo", retval);
       }
@@ -637,8 +637,7 @@ namespace GALLETECInfo
     /// </summary>
     private uint GetCounterMaxStartValue(uint widthBits)
     {
-      uint maxStartValue = (uint)((1L << ((int)(widthBits))) - 1L);
-      return maxStartValue;
+      return (uint)((1L << ((int)(widthBits))) - 1L);
     }
 
     private void AddMaximumSampleFrequency(uint boardIndex, uint moduleIndex, uint clockType, TreeNode parentTreeNode)
@@ -1002,7 +1001,7 @@ namespace GALLETECInfo
         AddGeneralModuleInfo(parentTreeNode, ref generalModuleInfo);
 
         TreeNode infoTreeNode = new TreeNode(String.Format("Data transfer rate: {0}",
-                                      GalletecCommon.FormatBitsPerSecond((uint)i2cModuleInfo.SpeedBitsPerSecond)));
+                                      GalletecCommon.FormatBitsPerSecond(i2cModuleInfo.SpeedBitsPerSecond)));
         parentTreeNode.Nodes.Add(infoTreeNode);
 
         infoTreeNode = new TreeNode(String.Format("Supports 7-bit addresses: {0}",

@@ -44,7 +44,7 @@ Public Class ModuleLocator
 
     Public Sub CloseGalletecDriver()
         ' The status is reset after closing, so a second call does nothing.
-        If _galletecOpenError = 0 Then
+        If _galletecOpenError = GalletecErrors.GALLETEC_ERROR_NONE Then
             GalletecDriver.galletecClose()
             _galletecOpenError = GalletecCommon.NotOpen
         End If
@@ -57,7 +57,7 @@ Public Class ModuleLocator
 
         ' The driver is left open after the scan. The caller must call CloseGalletecDriver.
         _galletecOpenError = OpenGalletecDriver()
-        If _galletecOpenError = 0 Then
+        If _galletecOpenError = GalletecErrors.GALLETEC_ERROR_NONE Then
 
             Dim numberOfBoards = GetNumberOfBoards()
             Dim boardIndex As UInteger = 0
@@ -131,7 +131,7 @@ Public Class ModuleLocator
             End If
 
             ' Only modules of this type are queried further.
-            If moduleType = &H30005UI Then
+            If moduleType = GalletecConstants.GALLETEC_MODULE_TYPE_AI Then
                 GetAnalogInputModuleInfo(boardIndex, moduleIndex)
             End If
             moduleIndex += 1
@@ -144,9 +144,9 @@ Public Class ModuleLocator
 
     Private Function GetAnalogInputModuleInfo(boardIndex As UInteger, moduleIndex As UInteger) As UInteger
 
-        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(&H30001UI)
+        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GalletecDriver.GALLETECGeneralModuleInfo_ID)
 
-        Dim aiModuleInfo As ADQAIModuleInfo = New ADQAIModuleInfo(&H60000UI)
+        Dim aiModuleInfo As ADQAIModuleInfo = New ADQAIModuleInfo(GalletecDriver.ADQAIModuleInfo_ID)
 
         ' The driver fills this unmanaged copy. It is read back, then freed before the error
         ' check, so the buffer is released on both paths.
@@ -191,7 +191,7 @@ Public Class ModuleLocator
 
     Private Function IsClockControlledModule(clockType As UInteger) As Boolean
 
-        Return clockType = &H80002UI OrElse clockType = &H80001UI
+        Return clockType = GalletecConstants.GALLETEC_CLOCK_TYPE_HARDWARE OrElse clockType = GalletecConstants.GALLETEC_CLOCK_TYPE_SOFTWARE
 
     End Function
 
@@ -199,11 +199,11 @@ Public Class ModuleLocator
 
         ' Stays empty when the board info query fails.
         Dim boardName As String = String.Empty
-        Dim boardInfo As GALLETECBoardInfo = New GALLETECBoardInfo(&H20001UI)
+        Dim boardInfo As GALLETECBoardInfo = New GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
 
         Dim galletecError = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
 
-        If galletecError = &H0 Then
+        If galletecError = GalletecErrors.GALLETEC_ERROR_NONE Then
             boardName = boardInfo.BoardName
         End If
 

@@ -82,9 +82,9 @@ Public Class AnalogInputModule
 	End Sub
 
 	Private Function GetTriggerInfo(boardIndex As UInt32, moduleIndex As UInt32) As UInt32
-		Dim hwTriggerInfo As New GalletecDriver.ADQHWTriggerInfo(&HB0000UI)
+		Dim hwTriggerInfo As New GalletecDriver.ADQHWTriggerInfo(GalletecDriver.ADQHWTriggerInfo_ID)
 		Dim galletecError = GalletecDriver.galletecGetHWTriggerInfo(boardIndex, moduleIndex, hwTriggerInfo)
-		If galletecError <> 0 Then
+		If galletecError <> GalletecDefinitions.GALLETEC_EOK Then
 			SetErrorInfo("galletecGetHWTriggerInfo", galletecError)
 		ElseIf hwTriggerInfo.HWTriggerStartSource <> 0 OrElse hwTriggerInfo.HWTriggerStopSource <> 0 Then
 			_hardwareTrigger = New HardwareTrigger(BoardIndex, ModuleIndex, hwTriggerInfo)
@@ -197,13 +197,13 @@ Public Class AnalogInputModule
 	Private Function SetChannelListAndFrequencySampleTime() As Boolean
 		Dim actualSampleFrequency As Double
 		Dim galletecError = GalletecDriver.galletecAISetChannelListAndFrequency(BoardIndex, ModuleIndex, _channelList, NumberOfChannels, DesiredSampleFrequency, actualSampleFrequency)
-		If galletecError = 0 Then
+		If galletecError = GalletecDefinitions.GALLETEC_EOK Then
 			UpdateActualSampleFrequencyAndSampleTime(actualSampleFrequency)
 		Else
 			Throw New ApplicationException($"Function galletecAISetChannelListAndFrequency returned Error number: 0x{galletecError:X}")
 		End If
 
-		Return galletecError = 0
+		Return galletecError = GalletecDefinitions.GALLETEC_EOK
 	End Function
 
 	Private Function IsUsingStartTrigger() As Boolean
@@ -233,7 +233,7 @@ Public Class AnalogInputModule
 		_totalFramesSkipped = 0
 		' Progress values are PropertyType codes. Worker_ProgressChanged turns them back into
 		' property change events on the thread that started the worker.
-		worker.ReportProgress(4)
+		worker.ReportProgress(CInt(GalletecCommon.PropertyType.AcquisitionStarting))
 		_physicalFrames = _physicalFrames1
 		_physicalIndex = 0
 		Dim numberOfFramesReturned As UInt32
@@ -242,20 +242,20 @@ Public Class AnalogInputModule
 		Dim framesHandle = System.Runtime.InteropServices.GCHandle.Alloc(_frames, Runtime.InteropServices.GCHandleType.Pinned)
 
 		If IsUsingStartTrigger() Then
-			worker.ReportProgress(5)
+			worker.ReportProgress(CInt(GalletecCommon.PropertyType.WaitingForStartTrigger))
 		End If
 		EnableHardwareTrigger()
 		_galletecError = GalletecDriver.galletecAIReadContinuousStart(BoardIndex, ModuleIndex, _notifyAfterFrames, StopAfterFrames, Nothing, IntPtr.Zero)
-		If _galletecError <> 0 Then
+		If _galletecError <> GalletecDefinitions.GALLETEC_EOK Then
 			framesHandle.Free()
 			_errorFunctionName = NameOf(GalletecDriver.galletecAIReadContinuousStart)
 			Return
 		End If
 
 		If IsUsingStartTrigger() Then
-			worker.ReportProgress(6)
+			worker.ReportProgress(CInt(GalletecCommon.PropertyType.StartTriggerEventOccured))
 		Else
-			worker.ReportProgress(7)
+			worker.ReportProgress(CInt(GalletecCommon.PropertyType.AcquisitionStarted))
 		End If
 
 		While True
@@ -265,12 +265,12 @@ Public Class AnalogInputModule
 			End If
 			_galletecError = GalletecDriver.galletecAIReadContinuous(BoardIndex, ModuleIndex, _frameLength, _notifyAfterFrames, _frames, True, numberOfFramesReturned)
 			_totalFramesAcquired += numberOfFramesReturned
-			If _galletecError <> 0 Then
+			If _galletecError <> GalletecDefinitions.GALLETEC_EOK Then
 				' Reaching StopAfterFrames ends the read with an error code. The code is cleared
 				' so that completion reports no error.
 				If StopAfterFrames > 0 AndAlso StopAfterFrames = _totalFramesAcquired Then
 					' end of acquisition has been reached
-					_galletecError = 0
+					_galletecError = GalletecDefinitions.GALLETEC_EOK
 					Exit While
 				Else
 					' Frames delivered together with an error are still converted before the loop
@@ -295,7 +295,7 @@ Public Class AnalogInputModule
 		CalculatePhysicalFrames(numberOfFramesReturned)
 		If RequestUpdateNumberOfFrames Then
 			RequestUpdateNumberOfFrames = False
-			worker.ReportProgress(3)
+			worker.ReportProgress(CInt(GalletecCommon.PropertyType.UpdateNumberOfFrames))
 		End If
 	End Sub
 
@@ -374,7 +374,7 @@ Public Class AnalogInputModule
 		_moduleIsBusy = False
 		RaisePropertyChanged(GalletecCommon.PropertyType.AcquisitionEnded)
 		RaisePropertyChanged(GalletecCommon.PropertyType.UpdateNumberOfFrames)
-		If _galletecError <> 0 Then
+		If _galletecError <> GalletecDefinitions.GALLETEC_EOK Then
 			SetErrorInfo(_errorFunctionName, _galletecError)
 			RaisePropertyChanged(GalletecCommon.PropertyType.AcquisitionErrorOccurred)
 		End If
@@ -392,7 +392,7 @@ Public Class AnalogInputModule
 	Public Function StopAcquisition() As UInt32
 		CancelAcquisition()
 		Dim galletecError = GalletecDriver.galletecStop(BoardIndex, ModuleIndex)
-		If galletecError <> 0 Then
+		If galletecError <> GalletecDefinitions.GALLETEC_EOK Then
 			SetErrorInfo(NameOf(GalletecDriver.galletecStop), galletecError)
 		End If
 
@@ -401,7 +401,7 @@ Public Class AnalogInputModule
 
 	Public Function ResetModule() As UInt32
 		Dim galletecError = GalletecDriver.galletecResetModule(BoardIndex, ModuleIndex)
-		If galletecError = 0 Then
+		If galletecError = GalletecDefinitions.GALLETEC_EOK Then
 			UpdateModuleInfo($"Reset board {BoardIndex} module {ModuleIndex}")
 		Else
 			SetErrorInfo(NameOf(GalletecDriver.galletecResetModule), galletecError)

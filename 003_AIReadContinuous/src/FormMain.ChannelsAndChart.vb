@@ -275,7 +275,7 @@ Partial Class FormMain
                 lvItem.SubItems.Add(aiModule.DefaultRange.RangeText)
                 lvItem.Tag = aiModule.DefaultRange
                 lvItem.BackColor = Color.Black
-                lvItem.ForeColor = GalletecCommon.ChannelColors(CInt(iChannel Mod GalletecCommon.ChannelColors.Length))
+                lvItem.ForeColor = GalletecCommon.ChannelColors(iChannel Mod GalletecCommon.ChannelColors.Length)
             Next
             ' By default the first two channels are checked, or all channels if there are fewer.
             CheckFirstChannels(2)

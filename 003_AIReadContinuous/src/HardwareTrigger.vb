@@ -10,7 +10,7 @@ Public Class HardwareTrigger
     ''' All edge, channel-list and rearm settings live in this struct, which EnableHardwareTrigger
     ''' hands to the driver; the edge and flag properties below only read and write its fields.
     ''' </summary>
-    Private _hardwareTriggerEnable As New GalletecDriver.ADQHWTriggerEnable(&HC0000UI)
+    Private _hardwareTriggerEnable As New GalletecDriver.ADQHWTriggerEnable(GalletecDriver.ADQHWTriggerEnable_ID)
     Private ReadOnly _boardIndex As UInteger
     Private ReadOnly _moduleIndex As UInteger
 

@@ -70,9 +70,9 @@ Public Class GalletecCommon
     ''' Список единиц измерения
     ''' </summary>
     Private Shared ReadOnly _physicalUnitNames As New Dictionary(Of UInteger, String) From {
-        {&HA0000UI, "Volt"},
-        {&HA0001UI, "Ampere"},
-        {&HA0002UI, "Ohm"}
+        {GalletecConstants.GALLETEC_PHYSICAL_UNIT_VOLT, "Volt"},
+        {GalletecConstants.GALLETEC_PHYSICAL_UNIT_AMPERE, "Ampere"},
+        {GalletecConstants.GALLETEC_PHYSICAL_UNIT_OHM, "Ohm"}
     }
 
     ''' <summary>
@@ -80,9 +80,9 @@ Public Class GalletecCommon
     ''' code.
     ''' </summary>
     Private Shared ReadOnly _physicalUnitSymbols As New Dictionary(Of UInteger, String) From {
-        {&HA0000UI, "V"},
-        {&HA0001UI, "A"},
-        {&HA0002UI, "Ω"}
+        {GalletecConstants.GALLETEC_PHYSICAL_UNIT_VOLT, "V"},
+        {GalletecConstants.GALLETEC_PHYSICAL_UNIT_AMPERE, "A"},
+        {GalletecConstants.GALLETEC_PHYSICAL_UNIT_OHM, "Ω"}
     }
 
     Public Shared Function GetPhysicalUnitName(physicalUnit As UInteger) As String
@@ -116,8 +116,7 @@ Public Class GalletecCommon
             endPos = boardName.Length
         End If
 
-        Dim modelName As String = boardName.Substring(startPos, endPos - startPos)
-        Return modelName
+        Return boardName.Substring(startPos, endPos - startPos)
     End Function
 
     ''' <summary>
@@ -263,10 +262,10 @@ Public Class GalletecCommon
         'helper function to toggle the DoubleBuffered property
         '// Use reflection to make the target control's DoubleBuffered property
         '// true.
-        Dim types As Type = GetType(Control)
+        Dim controlType As Type = GetType(Control)
         ' DoubleBuffered is protected on Control, so from outside it can only be set through
         ' reflection with NonPublic.
-        types.InvokeMember("DoubleBuffered", Reflection.BindingFlags.SetProperty Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic,
+        controlType.InvokeMember("DoubleBuffered", Reflection.BindingFlags.SetProperty Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic,
                            Nothing, ctrl, New Object() {True} )
     End Sub
 

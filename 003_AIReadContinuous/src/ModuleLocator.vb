@@ -80,7 +80,7 @@ Public Class ModuleLocator
 
                 ' Only modules reporting this type code are read as analog input modules. All
                 ' others are skipped without a message.
-                If moduleType = &H30005UI Then
+                If moduleType = GalletecConstants.GALLETEC_MODULE_TYPE_AI Then
                     GetAnalogInputModuleInfo(boardIndex, moduleIndex)
                 End If
 
@@ -107,10 +107,10 @@ Public Class ModuleLocator
         '//////////////////////////////////////////////////////////////////////////////////////////////////////
 
         '// Get b_InfoStruct corresponding to GALLETECGeneralModuleInfo type
-        Dim generalModuleInfo As New GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
+        Dim generalModuleInfo As New GalletecDriver.GALLETECGeneralModuleInfo(GalletecDriver.GALLETECGeneralModuleInfo_ID)
 
         '// Get b_InfoStruct corresponding to ADQAIModuleInfo type
-        Dim aiInfo As New GalletecDriver.ADQAIModuleInfo(&H60000UI)
+        Dim aiInfo As New GalletecDriver.ADQAIModuleInfo(GalletecDriver.ADQAIModuleInfo_ID)
 
         '// Allocate space for structure in unmanaged memory
         Dim ptr As IntPtr = Marshal.AllocHGlobal(CInt(aiInfo.Size))
@@ -160,14 +160,14 @@ Public Class ModuleLocator
 
     Private Function IsClockControlledModule(ByVal clockType As UInteger) As Boolean
         ' Only these two clock type codes count as able to use a sample clock.
-        Return clockType = &H80002UI OrElse clockType = &H80001UI
+        Return clockType = GalletecConstants.GALLETEC_CLOCK_TYPE_HARDWARE OrElse clockType = GalletecConstants.GALLETEC_CLOCK_TYPE_SOFTWARE
     End Function
 
     Private Function GetBoardName(ByVal boardIndex As UInteger) As String
         ' An empty name is returned when the board info cannot be read, and no error is raised for
         ' that.
         Dim result As String = ""
-        Dim boardInfo As New GalletecDriver.GALLETECBoardInfo(&H20001UI)
+        Dim boardInfo As New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
         If GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo) = GalletecDefinitions.GALLETEC_EOK Then
             result = boardInfo.BoardName
         End If

@@ -113,7 +113,7 @@ Public Class AIReadBufferTests
         Assert.Equal(-1.25, aiModule.PhysicalFrames(1), 3)
         Assert.Equal(0UI, aiModule.Reset())
         _locator.CloseGalletecDriver()
-        Assert.Equal(5UI, aiModule.Reset())
+        Assert.Equal(AIReadBuffer.CYNOTEC.Boards.GalletecErrors.GALLETEC_ERROR_NOT_OPEN, aiModule.Reset())
         Assert.Equal("Function galletecResetModule returned Error number: 0x5", _log.Last())
     End Sub
 End Class

@@ -96,7 +96,7 @@ namespace CYNOTEC.Utility.Tests
             var buffer = Sine(1000, 1, 1000);
             Assert.Equal(GalletecUtilityErrors.GALLETEC_UTILITY_ERROR_DIGITAL_LIMITS_INVALID, galletecUtilityCalculateRMSValue(buffer, 0, 1, 1000, DMax, DMax, PMin, PMax, out _));
             // fewer samples than one spectrum segment, then an unknown window
-            Assert.Equal(GalletecUtilityErrors.GALLETEC_UTILITY_ERROR_INVALID_PARAMETER_1, galletecUtilityFrequencySpectrum(Fs, buffer, 0, 1, 1000, 0, DMax, PMin, PMax, new double[512], out _, 512, 0, 0));
+            Assert.Equal(GalletecUtilityErrors.GALLETEC_UTILITY_ERROR_INVALID_PARAMETER_1, galletecUtilityFrequencySpectrum(Fs, buffer, 0, 1, 1000, 0, DMax, PMin, PMax, new double[512], out _, 512, GalletecUtilityConstants.FFT_WINDOW_FUNCTION_RECTANGULAR, 0));
             Assert.Equal(GalletecUtilityErrors.GALLETEC_UTILITY_ERROR_INVALID_PARAMETER_2, galletecUtilityFrequencySpectrum(Fs, buffer, 0, 1, 1000, 0, DMax, PMin, PMax, new double[256], out _, 256, 7, 0));
             // band limits in the wrong order
             Assert.Equal(GalletecUtilityErrors.GALLETEC_UTILITY_ERROR_INVALID_PARAMETER_2, galletecUtilityFilterFIRGenerateBandPassCoefficients(Fs, 2000, 500, new double[101], 100));
