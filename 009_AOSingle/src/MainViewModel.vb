@@ -400,8 +400,7 @@ Public Class MainViewModel
 
             If String.IsNullOrEmpty(validateResult) Then
                 ' Update the physical value and physical value string
-                Dim selectedDigitalValue = digitalValueToValidate
-                _digitalValue = selectedDigitalValue
+                _digitalValue = digitalValueToValidate
                 ' The count is used as entered. Only the physical side is derived from it.
                 _physicalToWrite = _selectedAoRange.DigitalToPhysical(digitalValueToValidate)
                 _physicalValueText = GalletecCommon.FormatPhysicalValue(_physicalToWrite)

@@ -63,7 +63,7 @@ Public Class FinModule
         ' time-out.
         Dim retValue As New FinReadData() With {
             .TimeOfMeasurement = DateTime.Now,
-            .HasError = (galletecError <> 0),
+            .HasError = (galletecError <> GalletecErrors.GALLETEC_ERROR_NONE),
             .Frequency = frequency,
             .HighTime = highTime
         }
@@ -76,7 +76,7 @@ Public Class FinModule
 
     Private Shared Function GetFinReadErrorText(galletecError As UInteger, timeoutMilliseconds As UInteger) As String
         Dim errorText = GalletecCommon.GetFunctionErrorText("galletecFINRead", galletecError)
-        If galletecError = 14 Then
+        If galletecError = GalletecErrors.GALLETEC_ERROR_TIMEOUT Then
             ' The call succeeded but no measurements were available before the time-out limit was reached  
             errorText += Environment.NewLine & String.Format("Time-out reached after {0} milliseconds", timeoutMilliseconds)
         End If
@@ -101,7 +101,7 @@ Public Class FinModule
     Public Function ResetModule() As Boolean
         Const FUNCTION_NAME As String = "galletecResetModule"
         Dim galletecError As UInteger = GalletecDriver.galletecResetModule(_BoardIndex, _ModuleIndex)
-        If (galletecError <> 0) Then
+        If (galletecError <> GalletecErrors.GALLETEC_ERROR_NONE) Then
             SetFunctionErrorInfo(FUNCTION_NAME, galletecError)
             Return False
         End If

@@ -258,8 +258,7 @@ Public Class MainViewModel
 
     Public ReadOnly Property [Error] As String Implements IDataErrorInfo.[Error]
         Get
-            Dim errorText As String = GetType(MainViewModel).Name & ".Error"
-            Return errorText
+            Return GetType(MainViewModel).Name & ".Error"
         End Get
     End Property
 #End Region

@@ -29,7 +29,7 @@ Public Class ModuleLocator
         Try
             _galletecOpenError = OpenGalletecDriver()
             ' After a failed open, FinModules stays empty and InfoText keeps the galletecOpen error.
-            If (_galletecOpenError <> 0) Then Exit Sub
+            If (_galletecOpenError <> GalletecErrors.GALLETEC_ERROR_NONE) Then Exit Sub
 
             ' FinModules is not cleared here, so a second call adds every module again.
             FindFinModules()
@@ -44,7 +44,7 @@ Public Class ModuleLocator
 
     Private Function OpenGalletecDriver() As UInteger
         Dim galletecError As UInteger = GalletecDriver.galletecOpen()
-        If (galletecError <> 0) Then
+        If (galletecError <> GalletecErrors.GALLETEC_ERROR_NONE) Then
             SetFunctionErrorInfo("galletecOpen", galletecError)
         End If
         Return galletecError
@@ -53,7 +53,7 @@ Public Class ModuleLocator
         Const FUNCTION_NAME As String = "galletecGetNumberOfBoards"
         Dim numberOfBoards As UInteger
         Dim galletecError As UInteger = GalletecDriver.galletecGetNumberOfBoards(numberOfBoards)
-        If (galletecError <> 0) Then
+        If (galletecError <> GalletecErrors.GALLETEC_ERROR_NONE) Then
             SetFunctionErrorInfo(FUNCTION_NAME, galletecError)
             ' Returning 0 boards makes FindFinModules find nothing.
             Return 0
@@ -68,7 +68,7 @@ Public Class ModuleLocator
             Dim numberOfModules As UInteger
             Dim galletecError As UInteger = GalletecDriver.galletecGetNumberOfModules(boardIndex, numberOfModules)
             ' A board that fails is skipped, and the scan goes on with the next board.
-            If (galletecError <> 0) Then
+            If (galletecError <> GalletecErrors.GALLETEC_ERROR_NONE) Then
                 SetFunctionErrorInfo("galletecGetNumberOfModules", galletecError)
             Else
                 GetFinModuleTypes(boardIndex, numberOfModules)
@@ -87,10 +87,10 @@ Public Class ModuleLocator
         Do While moduleIndex < numberOfModules
             Dim moduleType As UInteger
             galletecError = GalletecDriver.galletecGetModuleType(boardIndex, moduleIndex, moduleType)
-            If (galletecError <> 0) Then
+            If (galletecError <> GalletecErrors.GALLETEC_ERROR_NONE) Then
                 SetFunctionErrorInfo(FUNCTION_NAME, galletecError)
             Else
-                If (moduleType = &H30009UI) Then
+                If (moduleType = GalletecConstants.GALLETEC_MODULE_TYPE_FIN) Then
                     ' If the board info query fails, the name is empty and the module name starts
                     ' with ", Board".
                     Dim boardName As String = GetBoardName(boardIndex)
@@ -111,16 +111,16 @@ Public Class ModuleLocator
 
     Private Function GetBoardName(boardIndex As UInteger) As String
         Dim boardName As String = String.Empty
-        Dim boardInfo = New GalletecDriver.GALLETECBoardInfo(&H20001UI)
+        Dim boardInfo = New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
         Dim galletecError = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
-        If (galletecError = 0) Then
+        If (galletecError = GalletecErrors.GALLETEC_ERROR_NONE) Then
             boardName = boardInfo.BoardName
         End If
         Return boardName
     End Function
 
     Private Sub CloseGalletecDriver()
-        If _galletecOpenError = 0 Then
+        If _galletecOpenError = GalletecErrors.GALLETEC_ERROR_NONE Then
             GalletecDriver.galletecClose()
             ' Disable further operations to the ADQAPI
             _galletecOpenError = GalletecCommon.NotOpen

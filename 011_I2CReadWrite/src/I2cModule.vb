@@ -29,7 +29,7 @@ Public Class I2cModule
     Private _ModuleIndex As UInt32
     Private _ModuleName As String
     Private _Description As String
-    Private newPropertyValue As Byte()
+    Private _bytesRead As Byte()
 
     'A new instance of the class must be constructed with this constructor
     Public Sub New(ByVal boardName As String, ByVal boardIndex As UInt32, ByVal moduleIndex As UInt32, ByRef moduleInfo As GalletecDriver.GALLETECGeneralModuleInfo, ByRef i2cModuleInfo As GalletecDriver.ADQI2CModuleInfo)
@@ -109,7 +109,7 @@ Public Class I2cModule
 
         ' Any nonzero code counts as failure, a warning or hint included; the text goes to
         ' ModuleInfoText and the caller gets False.
-        If GALLETECError <> 0 Then
+        If GALLETECError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecI2CSetSlaveAddress", GALLETECError)
             result = False
         Else
@@ -151,7 +151,7 @@ Public Class I2cModule
         Dim bytesReadActual As UInt32 = Nothing
         Dim GALLETECError As UInt32 = GalletecDriver.galletecI2CRead(Me.BoardIndex, Me.ModuleIndex, numberOfBytesToRead, Me.BytesRead, bytesReadActual)
 
-        If GALLETECError <> 0 Then
+        If GALLETECError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecI2CRead", GALLETECError)
             result = False
         Else
@@ -168,10 +168,10 @@ Public Class I2cModule
     ''' <value></value>
     Public Property BytesRead() As Byte()
         Get
-            Return newPropertyValue
+            Return _bytesRead
         End Get
         Private Set(ByVal value As Byte())
-            newPropertyValue = value
+            _bytesRead = value
         End Set
     End Property
 
@@ -205,7 +205,7 @@ Public Class I2cModule
         ' array length is never negative, so the conversion to UInt32 cannot fail.
         Dim GALLETECError As UInt32 = GalletecDriver.galletecI2CWrite(Me.BoardIndex, Me.ModuleIndex, CType(bytes.Length, UInt32), bytes, bytesWritenActual)
 
-        If GALLETECError <> 0 Then
+        If GALLETECError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecI2CWrite", GALLETECError)
             result = False
         Else
@@ -251,7 +251,7 @@ Public Class I2cModule
         ' bytes must not be Nothing, as in Write.
         Dim GALLETECError As UInt32 = GalletecDriver.galletecI2CWriteThenRead(Me.BoardIndex, Me.ModuleIndex, CType(bytes.Length, UInt32), bytes, bytesWritenActual, numberOfBytesToRead, Me.BytesRead, bytesReadActual)
 
-        If GALLETECError <> 0 Then
+        If GALLETECError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecI2CWriteThenRead", GALLETECError)
             result = False
         Else
@@ -279,7 +279,7 @@ Public Class I2cModule
 
         Dim GALLETECError As UInt32 = GalletecDriver.galletecResetModule(Me.BoardIndex, Me.ModuleIndex)
 
-        If GALLETECError <> 0 Then
+        If GALLETECError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecResetModule", GALLETECError)
             result = False
         Else
@@ -384,7 +384,7 @@ Public Class ModuleLocator
         Try
             _galletecOpenError = OpenGalletecDriver()
 
-            If _galletecOpenError <> 0 Then
+            If _galletecOpenError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 ' OpenGalletecDriver has already put the error text in InfoText.
                 Return
             End If
@@ -408,7 +408,7 @@ Public Class ModuleLocator
     Private Function OpenGalletecDriver() As UInt32
         Dim galletecError As UInt32 = GalletecDriver.galletecOpen()
 
-        If galletecError <> 0 Then
+        If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecOpen", galletecError)
         End If
 
@@ -427,7 +427,7 @@ Public Class ModuleLocator
 
             ' A board whose module count cannot be read is skipped, and the search goes on with
             ' the next board.
-            If result <> 0 Then
+            If result <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 SetFunctionErrorInfo("galletecGetNumberOfModules", result)
             Else
                 GetModuleTypes(boardIndex, numberOfModules)
@@ -446,7 +446,7 @@ Public Class ModuleLocator
             Dim moduleType As UInt32
             galletecError = GalletecDriver.galletecGetModuleType(boardIndex, moduleIndex, moduleType)
             ' A failed type query skips only this module.
-            If galletecError <> 0 Then
+            If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 SetFunctionErrorInfo("galletecGetModuleType", galletecError)
             Else
                 ' check if it's a I2C module
@@ -465,8 +465,8 @@ Public Class ModuleLocator
     'Gets the module info for the I2C module and fills in name and description
     Private Function GetI2CModuleInfo(ByVal boardIndex As UInt32, ByVal moduleIndex As UInt32) As UInt32
         ' All modules
-        Dim moduleInfo As GalletecDriver.GALLETECGeneralModuleInfo = New GalletecDriver.GALLETECGeneralModuleInfo(GalletecConstants.GALLETEC_MODULE_TYPE_DO)
-        Dim i2cModuleInfo As GalletecDriver.ADQI2CModuleInfo = New GalletecDriver.ADQI2CModuleInfo(&HE0000UI)
+        Dim moduleInfo As GalletecDriver.GALLETECGeneralModuleInfo = New GalletecDriver.GALLETECGeneralModuleInfo(GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim i2cModuleInfo As GalletecDriver.ADQI2CModuleInfo = New GalletecDriver.ADQI2CModuleInfo(GalletecDriver.ADQI2CModuleInfo_ID)
 
         Dim ptr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(CInt(i2cModuleInfo.Size))
         ' False for fDeleteOld, since the block is fresh from AllocHGlobal and holds no earlier
@@ -482,7 +482,7 @@ Public Class ModuleLocator
         i2cModuleInfo = CType(Runtime.InteropServices.Marshal.PtrToStructure(ptr, GetType(GalletecDriver.ADQI2CModuleInfo)), GalletecDriver.ADQI2CModuleInfo)
         Runtime.InteropServices.Marshal.FreeHGlobal(ptr)
 
-        If galletecError <> 0 Then
+        If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecGetModuleInfo", galletecError)
             Return galletecError
         End If
@@ -510,7 +510,7 @@ Public Class ModuleLocator
         Dim boardCount As UInt32 = Nothing
         Dim result As UInt32 = GalletecDriver.galletecGetNumberOfBoards(boardCount)
 
-        If result <> 0 Then
+        If result <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecGetNumberOfBoards", result)
             ' With 0, FindI2CModules runs no iterations, and the error stays in InfoText.
             Return 0
@@ -522,13 +522,13 @@ Public Class ModuleLocator
     Private Function GetBoardName(ByVal boardIndex As UInt32) As String
         Dim result As String = String.Empty
 
-        Dim boardInfo As GalletecDriver.GALLETECBoardInfo = New GalletecDriver.GALLETECBoardInfo(GalletecConstants.ADO_QUERY_MODULE_TYPE)
+        Dim boardInfo As GalletecDriver.GALLETECBoardInfo = New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
 
         Dim galletecError = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
 
         ' On failure the name stays String.Empty, and GetModelName then returns an empty model
         ' name.
-        If galletecError = 0 Then
+        If galletecError = GalletecErrors.GALLETEC_ERROR_NONE Then
             result = boardInfo.BoardName
         End If
 
@@ -539,7 +539,7 @@ Public Class ModuleLocator
     Private Sub CloseGalletecDriver()
         ' Calls galletecClose only when the open succeeded; resetting to NotOpen makes a second call do
         ' nothing.
-        If _galletecOpenError = 0 Then
+        If _galletecOpenError = GalletecErrors.GALLETEC_ERROR_NONE Then
             GalletecDriver.galletecClose()
             _galletecOpenError = GalletecCommon.NotOpen
         End If

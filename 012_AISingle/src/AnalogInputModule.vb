@@ -85,7 +85,7 @@ Public Class AnalogInputModule
             galletecError = GalletecDriver.galletecAISetChannelAndRange(BoardIndex, ModuleIndex, channelIndex, rangeIndex)
             ' The cache is updated only on success, so after a failed call the same request
             ' reaches the driver again.
-            If galletecError = 0 Then
+            If galletecError = GalletecErrors.GALLETEC_ERROR_NONE Then
                 SetCurrentChannel(channelIndex)
                 SetCurrentRange(rangeIndex)
                 UpdateInfoText(String.Format("Board {0}, module {1}, channel {2}, range {3} configured", _BoardIndex, _ModuleIndex, channelIndex, _selectedRange.RangeText))
@@ -97,16 +97,16 @@ Public Class AnalogInputModule
     End Function
 
     Public Function ReadSingle(ByRef digitalValue As UInt32) As UInt32
-        Dim error1 As UInt32 = GalletecDriver.galletecReadSingle(BoardIndex, ModuleIndex, digitalValue)
-        If error1 <> 0 Then
-            SetFunctionErrorInfo("galletecReadSingle", error1)
+        Dim galletecError As UInt32 = GalletecDriver.galletecReadSingle(BoardIndex, ModuleIndex, digitalValue)
+        If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
+            SetFunctionErrorInfo("galletecReadSingle", galletecError)
         End If
-        Return error1
+        Return galletecError
     End Function
 
     Public Function Reset() As UInt32
         Dim galletecError As UInt32 = GalletecDriver.galletecResetModule(BoardIndex, ModuleIndex)
-        If galletecError <> 0 Then
+        If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecResetModule", galletecError)
         Else
             UpdateInfoText(String.Format("Reset board {0} module {1}", _BoardIndex, _ModuleIndex))

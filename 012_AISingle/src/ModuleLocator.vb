@@ -18,14 +18,14 @@ Public Class ModuleLocator
 
     Private Function OpenGalletecDriver() As UInteger
         Dim result As UInteger = GalletecDriver.galletecOpen()
-        If (result <> 0) Then SetFunctionErrorInfo("galletecOpen", result)
+        If (result <> GalletecErrors.GALLETEC_ERROR_NONE) Then SetFunctionErrorInfo("galletecOpen", result)
         Return result
     End Function
 
     Public Sub CloseGalletecDriver()
         ' Only a successful open (0) is closed. Resetting to NotOpen makes a second call do
         ' nothing.
-        If (galletecOpenError = 0) Then
+        If (galletecOpenError = GalletecErrors.GALLETEC_ERROR_NONE) Then
             GalletecDriver.galletecClose()
             galletecOpenError = GalletecCommon.NotOpen
         End If
@@ -34,7 +34,7 @@ Public Class ModuleLocator
     Private Function GetNumberOfBoards() As UInteger
         Dim boardsNumber As UInteger
         Dim result As UInteger = GalletecDriver.galletecGetNumberOfBoards(boardsNumber)
-        If (result <> 0) Then
+        If (result <> GalletecErrors.GALLETEC_ERROR_NONE) Then
             SetFunctionErrorInfo("galletecGetNumberOfBoards", result)
             ' Returning 0 on failure makes the board loop in FindGalletecModules run zero times.
             Return 0
@@ -46,14 +46,14 @@ Public Class ModuleLocator
         ' The result is kept so CloseGalletecDriver knows whether there is anything to close. If the
         ' open fails, no modules are added.
         galletecOpenError = OpenGalletecDriver()
-        If (galletecOpenError <> 0) Then Exit Sub
+        If (galletecOpenError <> GalletecErrors.GALLETEC_ERROR_NONE) Then Exit Sub
         Dim numberOfBoards As UInteger = GetNumberOfBoards()
         Dim boardIndex As UInteger = 0
         Dim modulesNumber As UInteger
         While (boardIndex < numberOfBoards)
             Dim result As UInteger = GalletecDriver.galletecGetNumberOfModules(boardIndex, modulesNumber)
             ' A failing board is reported and skipped, and the remaining boards are still scanned.
-            If (result <> 0) Then
+            If (result <> GalletecErrors.GALLETEC_ERROR_NONE) Then
                 SetFunctionErrorInfo("galletecGetNumberOfModules", result)
                 boardIndex += 1UI
                 Continue While
@@ -70,22 +70,22 @@ Public Class ModuleLocator
         While (moduleIndex < numberOfModules)
             result = GalletecDriver.galletecGetModuleType(boardIndex, moduleIndex, moduleType)
             ' A failing module is reported and skipped. Only the last call's result is returned.
-            If (result <> 0) Then
+            If (result <> GalletecErrors.GALLETEC_ERROR_NONE) Then
                 SetFunctionErrorInfo("galletecGetModuleType", result)
                 moduleIndex += 1UI
                 Continue While
             End If
             ' Only modules of this type are read as analog input. Other types are passed over
             ' without a message.
-            If moduleType = &H30005UI Then GetAnalogInputModuleInfo(boardIndex, moduleIndex)
+            If moduleType = GalletecConstants.GALLETEC_MODULE_TYPE_AI Then GetAnalogInputModuleInfo(boardIndex, moduleIndex)
             moduleIndex += 1UI
         End While
         Return result
     End Function
 
     Private Function GetAnalogInputModuleInfo(boardIndex As UInteger, moduleIndex As UInteger) As UInteger
-        Dim generalInfo = New GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
-        Dim aiInfo = New GalletecDriver.ADQAIModuleInfo(&H60000UI)
+        Dim generalInfo = New GalletecDriver.GALLETECGeneralModuleInfo(GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim aiInfo = New GalletecDriver.ADQAIModuleInfo(GalletecDriver.ADQAIModuleInfo_ID)
         ' The driver writes the analog input info through a pointer, so it gets an unmanaged
         ' buffer. The buffer is copied back and freed before the result check, so failures release
         ' it too.
@@ -97,7 +97,7 @@ Public Class ModuleLocator
         Dim result As UInteger = GalletecDriver.galletecGetModuleInfo(boardIndex, moduleIndex, generalInfo, aiInfo.Size, data, infoSize)
         aiInfo = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(data, GetType(GalletecDriver.ADQAIModuleInfo)), GalletecDriver.ADQAIModuleInfo)
         System.Runtime.InteropServices.Marshal.FreeHGlobal(data)
-        If (result <> 0) Then
+        If (result <> GalletecErrors.GALLETEC_ERROR_NONE) Then
             SetFunctionErrorInfo("galletecGetModuleInfo", result)
             Return result
         End If
@@ -115,10 +115,10 @@ Public Class ModuleLocator
 
     Private Function GetBoardName(boardIndex As UInteger) As String
         Dim boardName As String = ""
-        Dim boardInfo = New GalletecDriver.GALLETECBoardInfo(&H20001UI)
+        Dim boardInfo = New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
         Dim result As UInteger = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
         ' On failure the name stays empty and no error is reported.
-        If (result = 0) Then boardName = boardInfo.BoardName
+        If (result = GalletecErrors.GALLETEC_ERROR_NONE) Then boardName = boardInfo.BoardName
         Return boardName
     End Function
 

@@ -15,8 +15,7 @@ Public Class ErrorInfoViewModelBase : Inherits ViewModelBase
     ''' True only while no property has a recorded error.
     ''' </summary>
     Public Overridable Function IsInputValid() As Boolean
-        Dim rtn As Boolean = (_errorInfo.Count = 0)
-        Return rtn
+        Return _errorInfo.Count = 0
     End Function
 
     ''' <summary>

@@ -210,7 +210,7 @@ Public Class IrqModule
         _context = SynchronizationContext.Current
         _callback = If(UseIrqCallbackFunction, New galletecIrqCallback(AddressOf IrqCallback), Nothing)
         Dim galletecError = galletecEnableIRQ(_BoardIndex, _ModuleIndex, _irqEnable, _callback, ADQIRQStatus_ID, IntPtr.Zero)
-        If galletecError <> 0 Then
+        If galletecError <> GALLETEC_ERROR_NONE Then
             _callback = Nothing
             SetFunctionErrorInfo("galletecEnableIRQ", galletecError)
             Return
@@ -231,7 +231,7 @@ Public Class IrqModule
         Do
             Dim status As New ADQIRQStatus(ADQIRQStatus_ID)
             Dim galletecError = galletecWaitIRQ(_BoardIndex, _ModuleIndex, status, CUInt(timeout))
-            If galletecError = 0 Then
+            If galletecError = GALLETEC_ERROR_NONE Then
                 Dim time = DateTime.Now
                 Dispatch(Sub() OnIrq(status, time))
             ElseIf galletecError = GALLETEC_ERROR_TIMEOUT Then
@@ -248,7 +248,7 @@ Public Class IrqModule
     Private Function IrqCallback(boardIndex As UInteger, moduleIndex As UInteger, ByRef irqStatus As ADQIRQStatus, galletecError As UInteger, userContext As IntPtr) As UInteger
         Dim status = irqStatus
         Dim time = DateTime.Now
-        If galletecError <> 0 Then
+        If galletecError <> GALLETEC_ERROR_NONE Then
             Dispatch(Sub() SetFunctionErrorInfo("galletecIrqCallback", galletecError))
         Else
             Dispatch(Sub() OnIrq(status, time))
@@ -298,13 +298,13 @@ Public Class IrqModule
         End If
         _callback = Nothing
         IsModuleIdle = True
-        If galletecError <> 0 Then
+        If galletecError <> GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecDisableIRQ", galletecError)
             Return
         End If
         Dim irqCount As UInteger
         galletecError = galletecGetIRQCount(_BoardIndex, _ModuleIndex, irqCount)
-        If galletecError <> 0 Then
+        If galletecError <> GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecGetIRQCount", galletecError)
         Else
             ModuleInfoText = String.Format("IRQ disabled on board {0}, module {1}, IRQ count {2}", _BoardIndex, _ModuleIndex, irqCount)
@@ -320,7 +320,7 @@ Public Class IrqModule
             DisableInterrupt()
         End If
         Dim galletecError As UInteger = galletecResetModule(_BoardIndex, _ModuleIndex)
-        If galletecError <> 0 Then
+        If galletecError <> GALLETEC_ERROR_NONE Then
             SetFunctionErrorInfo("galletecResetModule", galletecError)
             Return False
         End If

@@ -154,8 +154,8 @@ Public Class ModuleLocator
     Private Function GetDIModuleInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger) As UInteger
         Dim gmiError As UInteger = 0
         Dim numberOfBytes As UInteger
-        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
-        Dim subModuleInfo As ADQDIModuleInfo = New ADQDIModuleInfo(262145UI)
+        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETECGeneralModuleInfo_ID)
+        Dim subModuleInfo As ADQDIModuleInfo = New ADQDIModuleInfo(ADQDIModuleInfo_ID)
         ' The buffer size and the size passed to the driver are both subModuleInfo.Size, so
         ' the two stay equal.
         Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
@@ -190,8 +190,8 @@ Public Class ModuleLocator
     Private Function GetDIOModuleInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger) As UInteger
         Dim gmiError As UInteger = 0
         Dim numberOfBytes As UInteger
-        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
-        Dim subModuleInfo As ADQDIOModuleInfo = New ADQDIOModuleInfo(GALLETEC_DIO_INPUT)
+        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETECGeneralModuleInfo_ID)
+        Dim subModuleInfo As ADQDIOModuleInfo = New ADQDIOModuleInfo(ADQDIOModuleInfo_ID)
         Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
 
         Marshal.StructureToPtr(subModuleInfo, moduleInfoPtr, False)
@@ -218,8 +218,8 @@ Public Class ModuleLocator
     Private Function GetDOModuleInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger) As UInteger
         Dim gmiError As UInteger = 0
         Dim numberOfBytes As UInteger
-        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
-        Dim subModuleInfo As ADQDOModuleInfo = New ADQDOModuleInfo(GALLETEC_DIO_INPUT)
+        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETECGeneralModuleInfo_ID)
+        Dim subModuleInfo As ADQDOModuleInfo = New ADQDOModuleInfo(ADQDOModuleInfo_ID)
         Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
 
         Marshal.StructureToPtr(subModuleInfo, moduleInfoPtr, False)
@@ -248,7 +248,7 @@ Public Class ModuleLocator
         Dim numberOfBytes As UInteger
         ' No detail structure is passed (size 0, IntPtr.Zero), so only the general info is
         ' filled in.
-        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
+        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETECGeneralModuleInfo_ID)
 
         '***Call GALLETEC function***
         'Note: The ADQEXTintInfo structure is omitted.
@@ -270,7 +270,7 @@ Public Class ModuleLocator
         Dim gmiError As UInteger = 0
         Dim numberOfBytes As UInteger
         ' No detail structure is passed here either, so only the general info is filled in.
-        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
+        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETECGeneralModuleInfo_ID)
 
         '***Call GALLETEC function***
         'Note: The GALLETECCounterInfo structure is omitted.
@@ -291,8 +291,8 @@ Public Class ModuleLocator
     Private Function GetAIModuleInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger) As UInteger
         Dim gmiError As UInteger = 0
         Dim numberOfBytes As UInteger
-        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETEC_MODULE_TYPE_DO)
-        Dim subModuleInfo As ADQAIModuleInfo = New ADQAIModuleInfo(393216UI)
+        Dim generalInfo As GALLETECGeneralModuleInfo = New GALLETECGeneralModuleInfo(GALLETECGeneralModuleInfo_ID)
+        Dim subModuleInfo As ADQAIModuleInfo = New ADQAIModuleInfo(ADQAIModuleInfo_ID)
         Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(subModuleInfo.Size))
 
         Marshal.StructureToPtr(subModuleInfo, moduleInfoPtr, False)
@@ -323,7 +323,7 @@ Public Class ModuleLocator
     ''' </summary>
     Private Function GetIrqInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger, ByRef generalInfo As GALLETECGeneralModuleInfo, portWidthBits As UInteger) As UInteger
         Dim gmiError As UInteger
-        Dim irqInfo As ADQIRQInfo = New ADQIRQInfo(458753UI)
+        Dim irqInfo As ADQIRQInfo = New ADQIRQInfo(ADQIRQInfo_ID)
 
         'Get the IRQ info of the module specified by the board- and module index.
         gmiError = galletecGetIRQInfo(boardIndex, moduleIndex, irqInfo)
@@ -358,10 +358,10 @@ Public Class ModuleLocator
     Private Function GetBoardName(boardIndex As UInteger) As String
         Dim boardName As String = String.Empty
         Dim gmError As UInteger
-        Dim boardInfo As GALLETECBoardInfo = New GALLETECBoardInfo(131073UI)
+        Dim boardInfo As GALLETECBoardInfo = New GALLETECBoardInfo(GALLETECBoardInfo_ID)
 
         gmError = galletecGetBoardInfo(boardIndex, boardInfo)
-        If gmError = 0UI Then
+        If gmError = GALLETEC_ERROR_NONE Then
             boardName = boardInfo.BoardName
         End If
 
