@@ -84,7 +84,7 @@ Public Class AnalogInputModule
     ''' </summary>
     Public Function ConfigureModule(channelIndex As UInt32, rangeIndex As UInt32) As UInt32
         Dim errorCode = GalletecDriver.galletecAISetChannelAndRange(BoardIndex, ModuleIndex, channelIndex, rangeIndex)
-        If errorCode = 0 Then
+        If errorCode = GalletecErrors.GALLETEC_ERROR_NONE Then
             _selectedChannelIndex = channelIndex
             _selectedRangeIndex = rangeIndex
             _selectedRange = _ranges(CInt(rangeIndex))

@@ -92,10 +92,10 @@ Public Class CounterModule
         Dim clockSourceValue = ClockSourceValues(clockSourceIndex).ClockSourceValue
         Dim counterModeValue = GalletecCommon.Counter8254Modes(counterModeIndex)
         Dim errorCode = GalletecDriver.galletecCNTRConfig(BoardIndex, ModuleIndex, clockSourceValue, counterModeValue, startValue)
-        If errorCode <> 0UI Then
+        If errorCode <> GalletecErrors.GALLETEC_ERROR_NONE Then
             ' Notify the caller about the error.
             ErrorTextChanged("galletecCNTRConfig", errorCode)
-        ElseIf errorCode = 0UI Then
+        ElseIf errorCode = GalletecErrors.GALLETEC_ERROR_NONE Then
             ' Set the configuration values.
             _selectedClockSourceIndex = CType(clockSourceIndex, UInt32)
             _selectedCounterModeIndex = CType(counterModeIndex, UInt32)

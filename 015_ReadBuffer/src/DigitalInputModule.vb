@@ -36,13 +36,13 @@ Public Class DigitalInputModule
             Dim errorCode = GalletecDriver.galletecDIOSetDirection(BoardIndex, ModuleIndex, GalletecConstants.GALLETEC_DIO_INPUT)
             ' On failure the direction is left as the driver has it, and the error is reported
             ' and returned.
-            If errorCode <> 0UI Then
+            If errorCode <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 ' Notify the caller about the error.
                 ErrorTextChanged("galletecDIOSetDirection", errorCode)
                 Return errorCode
             End If
         End If
-        Return 0
+        Return GalletecErrors.GALLETEC_ERROR_NONE
     End Function
 
 End Class

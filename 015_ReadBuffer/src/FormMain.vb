@@ -149,7 +149,7 @@ Public Class FormMain
     ''' </summary>
     Private Async Sub BtnRead_Click(sender As Object, e As EventArgs) Handles btnRead.Click
         Dim inputModule = _selectedModule
-        If ConfigureModule(inputModule) <> 0 Then Exit Sub
+        If ConfigureModule(inputModule) <> GalletecErrors.GALLETEC_ERROR_NONE Then Exit Sub
 
         Try
             inputModule.ValidateConfigurationValues()
@@ -185,7 +185,7 @@ Public Class FormMain
         If TypeOf inputModule Is AnalogInputModule Then
             ' The comboboxes are filled from 0 in order, so the index is the channel or range.
             Dim errorCode = DirectCast(inputModule, AnalogInputModule).ConfigureModule(CUInt(coBoxChannels.SelectedIndex), CUInt(coBoxRanges.SelectedIndex))
-            If errorCode <> 0 Then AddInfoTextLine($"Function galletecAISetChannelAndRange returned Error number: &H{errorCode:X}")
+            If errorCode <> GalletecErrors.GALLETEC_ERROR_NONE Then AddInfoTextLine($"Function galletecAISetChannelAndRange returned Error number: &H{errorCode:X}")
             Return errorCode
         ElseIf TypeOf inputModule Is CounterModule Then
             Dim startValue As UInteger
@@ -204,7 +204,7 @@ Public Class FormMain
     ''' bits, counter ones as counts.
     ''' </summary>
     Private Sub ShowValues(inputModule As IInputModule)
-        If inputModule.GalletecError <> 0 Then
+        If inputModule.GalletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
             AddInfoTextLine($"Function galletecReadBuffer returned Error number: &H{inputModule.GalletecError:X}")
         End If
 
@@ -235,9 +235,9 @@ Public Class FormMain
 
     Private Sub StopReading()
         Dim isRunning As Boolean
-        If _selectedModule.GetModuleStatus(isRunning) <> 0 OrElse Not isRunning Then Exit Sub
+        If _selectedModule.GetModuleStatus(isRunning) <> GalletecErrors.GALLETEC_ERROR_NONE OrElse Not isRunning Then Exit Sub
         Dim errorCode = _selectedModule.StopAcquisition()
-        If errorCode <> 0 Then AddInfoTextLine($"Function galletecStop returned Error number: &H{errorCode:X}")
+        If errorCode <> GalletecErrors.GALLETEC_ERROR_NONE Then AddInfoTextLine($"Function galletecStop returned Error number: &H{errorCode:X}")
     End Sub
 
     ''' <summary>

@@ -110,8 +110,7 @@ Public Class GalletecCommon
         If indexStart < 0 Then indexStart = 0
         Dim indexEnd = boardName.IndexOf(" ", indexStart)
         If indexEnd < 0 Then indexEnd = boardName.Length
-        Dim modelName = boardName.Substring(indexStart, indexEnd - indexStart)
-        Return modelName
+        Return boardName.Substring(indexStart, indexEnd - indexStart)
     End Function
 
     ''' <summary>

@@ -204,7 +204,7 @@ Public Class InputModule
     ''' </summary>
     Public Function Reset() As UInteger Implements IInputModule.Reset
         GalletecError = Boards.GalletecDriver.galletecResetModule(BoardIndex, ModuleIndex)
-        If GalletecError = 0 Then
+        If GalletecError = Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
             InfoTextChanged(
                 String.Format("Reset Board {0}, Module {1}", BoardIndex, ModuleIndex))
         Else
@@ -224,7 +224,7 @@ Public Class InputModule
         Dim currentBuf As UInteger
         ' Only the running flag is returned to the caller. The current buffer index is discarded.
         Dim errorCode As UInteger = Boards.GalletecDriver.galletecReadContinuousStatus(BoardIndex, ModuleIndex, False, currentBuf, isRunning)
-        If errorCode <> 0 Then
+        If errorCode <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
             ErrorTextChanged("galletecReadContinuousStatus", errorCode)
         End If
         Return errorCode
@@ -243,7 +243,7 @@ Public Class InputModule
         Dim errorCode As UInteger = Boards.GalletecDriver.galletecSetFrequency(BoardIndex, ModuleIndex, _desiredSampleFrequency,
                                                     actualFrequency)
 
-        If errorCode <> 0 Then
+        If errorCode <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
             ErrorTextChanged("galletecSetFrequency", errorCode)
             actualFrequency = 0.0
         Else

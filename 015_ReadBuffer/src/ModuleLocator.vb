@@ -59,7 +59,7 @@ nextLoop:
     ''' driver this instance no longer holds open.
     ''' </summary>
     Public Sub CloseGalletecDriver()
-        If _galletecOpenError = 0 Then
+        If _galletecOpenError = Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
             Boards.GalletecDriver.galletecClose()
             _galletecOpenError = GalletecCommon.NotOpen
         End If
@@ -113,13 +113,13 @@ nextLoop:
         Dim galletecError As UInteger = 0
 
         ' Type codes not listed here return 0 and add no module.
-        If moduleType = &H30000UI Then
+        If moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DI Then
             galletecError = GetDIModuleInfo(boardIndex, moduleIndex)
-        ElseIf moduleType = &H30002UI Then
+        ElseIf moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DIO Then
             galletecError = GetDIOModuleInfo(boardIndex, moduleIndex)
-        ElseIf moduleType = &H30003UI Then
+        ElseIf moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_CNTR Then
             galletecError = GetCounterModuleInfo(boardIndex, moduleIndex)
-        ElseIf moduleType = &H30005UI Then
+        ElseIf moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_AI Then
             galletecError = GetAIModuleInfo(boardIndex, moduleIndex)
         End If
 
@@ -133,8 +133,8 @@ nextLoop:
     Private Function GetDIModuleInfo(ByVal boardIndex As UInteger, ByVal moduleIndex As UInteger) As UInteger
         Dim galletecError As UInteger
 
-        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
-        Dim diInfo As New Boards.GalletecDriver.ADQDIModuleInfo(&H40001UI)
+        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(Boards.GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim diInfo As New Boards.GalletecDriver.ADQDIModuleInfo(Boards.GalletecDriver.ADQDIModuleInfo_ID)
 
         Dim diInfoSize As Integer = CInt(diInfo.Size)
         Dim diInfoPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(diInfoSize)
@@ -175,8 +175,8 @@ nextLoop:
     Private Function GetDIOModuleInfo(ByVal boardIndex As UInteger, ByVal moduleIndex As UInteger) As UInteger
         Dim galletecError As UInteger
 
-        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
-        Dim dioInfo As New Boards.GalletecDriver.ADQDIOModuleInfo(&H40000UI)
+        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(Boards.GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim dioInfo As New Boards.GalletecDriver.ADQDIOModuleInfo(Boards.GalletecDriver.ADQDIOModuleInfo_ID)
 
         Dim dioInfoSize As Integer = CInt(dioInfo.Size)
         Dim dioInfoPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(dioInfoSize)
@@ -213,8 +213,8 @@ nextLoop:
     ''' module.
     ''' </summary>
     Private Function GetCounterModuleInfo(ByVal boardIndex As UInteger, ByVal moduleIndex As UInteger) As UInteger
-        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
-        Dim cntrInfo As New Boards.GalletecDriver.ADQCNTRModuleInfo(&H50000UI)
+        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(Boards.GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim cntrInfo As New Boards.GalletecDriver.ADQCNTRModuleInfo(Boards.GalletecDriver.ADQCNTRModuleInfo_ID)
 
         Dim cntrInfoSize As Integer = CInt(cntrInfo.Size)
         Dim cntrInfoPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(cntrInfoSize)
@@ -236,10 +236,10 @@ nextLoop:
         End If
 
         Dim boardName As String = GetBoardName(boardIndex)
-        If cntrInfo.CounterType <> &H90000UI Then
+        If cntrInfo.CounterType <> Boards.GalletecConstants.GALLETEC_CNTR_TYPE_8254 Then
             UpdateInfoText(String.Format("Board {0}, {1}, Module {2} unsupported counter type found.",
                                           boardIndex, boardName, moduleIndex))
-            Return 11
+            Return Boards.GalletecErrors.GALLETEC_ERROR_UNSUPPORTED
         End If
 
         If IsClockControlledModule(generalInfo.ClockType) Then
@@ -258,8 +258,8 @@ nextLoop:
     Private Function GetAIModuleInfo(ByVal boardIndex As UInteger, ByVal moduleIndex As UInteger) As UInteger
         Dim galletecError As UInteger
 
-        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
-        Dim aiInfo As New Boards.GalletecDriver.ADQAIModuleInfo(&H60000UI)
+        Dim generalInfo As New Boards.GalletecDriver.GALLETECGeneralModuleInfo(Boards.GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim aiInfo As New Boards.GalletecDriver.ADQAIModuleInfo(Boards.GalletecDriver.ADQAIModuleInfo_ID)
 
         Dim aiInfoSize As Integer = CInt(aiInfo.Size)
         Dim aiInfoPtr As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(aiInfoSize)
@@ -286,7 +286,7 @@ nextLoop:
                                              & Environment.NewLine _
                                              & "Please update to a newer version of this program.", _
                                              boardIndex, boardName, moduleIndex))
-                Return 11
+                Return Boards.GalletecErrors.GALLETEC_ERROR_UNSUPPORTED
             End If
 
             If IsClockControlledModule(generalInfo.ClockType) Then
@@ -303,8 +303,8 @@ nextLoop:
     ''' A module counts as clock-controlled only for these two clock type codes.
     ''' </summary>
     Private Function IsClockControlledModule(ByVal clockType As UInteger) As Boolean
-        Return clockType = &H80002UI _
-               OrElse clockType = &H80001UI
+        Return clockType = Boards.GalletecConstants.GALLETEC_CLOCK_TYPE_HARDWARE _
+               OrElse clockType = Boards.GalletecConstants.GALLETEC_CLOCK_TYPE_SOFTWARE
     End Function
 
     ''' <summary>
@@ -313,10 +313,10 @@ nextLoop:
     ''' </summary>
     Private Function GetBoardName(ByVal boardIndex As UInteger) As String
         Dim boardName As String = ""
-        Dim boardInfo As New Boards.GalletecDriver.GALLETECBoardInfo(&H20001UI)
+        Dim boardInfo As New Boards.GalletecDriver.GALLETECBoardInfo(Boards.GalletecDriver.GALLETECBoardInfo_ID)
 
         Dim galletecError As UInteger = Boards.GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
-        If galletecError = 0 Then
+        If galletecError = Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
             boardName = boardInfo.BoardName
         Else
             SetFunctionErrorInfo("galletecGetBoardInfo", galletecError)

@@ -19,7 +19,7 @@ Public Class ReadBufferTests
         Dim input = Path.Combine(Path.GetTempPath(), "readbuffer-tests-input.txt")
         File.WriteAllText(input, "ai 0 2.5" & vbLf & "ai 3 -1.25" & vbLf & "di 0xA5" & vbLf & "dio 0x1234" & vbLf)
         Environment.SetEnvironmentVariable("GALLETEC_INPUT", input)
-        Dim types As New List(Of UInteger) From {&H30000UI, &H30002UI, &H30003UI, &H30005UI}
+        Dim types As New List(Of UInteger) From {GalletecConstants.GALLETEC_MODULE_TYPE_DI, GalletecConstants.GALLETEC_MODULE_TYPE_DIO, GalletecConstants.GALLETEC_MODULE_TYPE_CNTR, GalletecConstants.GALLETEC_MODULE_TYPE_AI}
         _locator = New ModuleLocator(_modules, types, Sub(s, e) _log.Add(e.InfoText))
         _locator.FindGalletecModules()
         For Each inputModule In _modules
