@@ -41,8 +41,7 @@ Public Class AnalogInputModule
 	Private Sub AddRanges(ByRef galletecAiModuleInfo As GalletecDriver.ADQAIModuleInfo)
 		For rangeIndex = 0 To galletecAiModuleInfo.NumberOfRanges - 1
 			Dim range = galletecAiModuleInfo.Ranges(rangeIndex)
-			Dim r = New AnalogRange(rangeIndex, range.PhysicalUnit, range.DigitalMin, range.DigitalMax, range.PhysicalMin, range.PhysicalMax)
-			Ranges.Add(r)
+			Ranges.Add(New AnalogRange(rangeIndex, range.PhysicalUnit, range.DigitalMin, range.DigitalMax, range.PhysicalMin, range.PhysicalMax))
 		Next
 	End Sub
 
@@ -303,11 +302,11 @@ Public Class AnalogInputModule
 		Dim numberOfValuesReturned = numberOfFramesReturned * _frameLength
 		Dim digitalIndex As UInt32 = 0
 		While digitalIndex < numberOfValuesReturned
-			Dim framesProcessed = ProcessFrames(numberOfValuesReturned, _physicalIndex, digitalIndex)
+			Dim valuesProcessed = ProcessFrames(numberOfValuesReturned, _physicalIndex, digitalIndex)
 			' Both indices advance by values. Because _displayBufferLength is a whole number of
 			' frames, _physicalIndex always stays on a frame boundary.
-			digitalIndex += framesProcessed
-			_physicalIndex += framesProcessed
+			digitalIndex += valuesProcessed
+			_physicalIndex += valuesProcessed
 			If _physicalIndex >= _displayBufferLength Then
 				SwitchDisplayFrameBuffer()
 				_physicalIndex = 0
@@ -322,7 +321,7 @@ Public Class AnalogInputModule
 	''' 2, each column converts 2 values and 6 is returned.
 	''' </summary>
 	Private Function ProcessFrames(numberOfValuesReturned As UInt32, physicalIndex As UInt32, digitalIndex As UInt32) As UInt32
-		Dim framesProcessed As UInt32 = 0
+		Dim valuesProcessed As UInt32 = 0
 		For channelIndex = 0 To _frameLength - 1
 			' Column c is converted with the range of the c-th ChannelSettings entry, so the list
 			' order must match the order in which values appear in a frame.
@@ -333,11 +332,11 @@ Public Class AnalogInputModule
 				_physicalFrames(physicalAdr) = range.DigitalToPhysical(_frames(digitalAdr))
 				digitalAdr += _frameLength
 				physicalAdr += _frameLength
-				framesProcessed += 1
+				valuesProcessed += 1
 			End While
 		Next
 
-		Return framesProcessed
+		Return valuesProcessed
 	End Function
 
 	''' <summary>

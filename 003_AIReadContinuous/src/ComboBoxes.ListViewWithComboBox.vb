@@ -1,12 +1,12 @@
 Imports System.Windows.Forms
 
-'/// <remows>
+'/// <remarks>
 '/// Inhibit the flickering of the combo box.  Prevent the Combo box from hiding
 '/// when the scrolling occurs when using the scroll bars or using the mouse.
 '/// 
 '/// We could also make these combo boxes hidden when scrolling and shown again
 '/// when finished scrolling.
-'/// </remows>
+'/// </remarks>
 Public Class ListViewWithComboBox
     Inherits System.Windows.Forms.ListView
 

@@ -185,7 +185,7 @@ Public Class FormMain
     ''' </summary>
     Private Sub DisplayChartValues()
         Dim frameLength As Integer = CInt(_selectedAiModule.FrameLength)
-        Dim numberOfFrames As UInt32 = _selectedAiModule.DisplayBufferLength
+        Dim displayBufferLength As UInt32 = _selectedAiModule.DisplayBufferLength
         Dim values() As Double = _selectedAiModule.DisplayBuffer
 
         Chart1.SuspendLayout()
@@ -193,15 +193,15 @@ Public Class FormMain
         ' setting, and those come from the same checked items that set FrameLength.
         For iSeries As Integer = 0 To frameLength - 1
             Dim chSeries As Series = Chart1.Series(iSeries)
-            Dim iFrame As Integer = iSeries
+            Dim valueIndex As Integer = iSeries
             Dim xValueIndex As Integer = 0
-            Do While iFrame < numberOfFrames
-                Dim yValue As Double = values(iFrame)
+            Do While valueIndex < displayBufferLength
+                Dim yValue As Double = values(valueIndex)
                 ' The x value is the frame index within the buffer, so _xAxisLabels needs at least
                 ' DisplayBufferLength / frameLength entries.
                 Dim chDataPoint As New DataPoint(xValueIndex, yValue) With {.AxisLabel = _xAxisLabels(xValueIndex)}
                 chSeries.Points.Add(chDataPoint)
-                iFrame += frameLength
+                valueIndex += frameLength
                 xValueIndex += 1
             Loop
         Next

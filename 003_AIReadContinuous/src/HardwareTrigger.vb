@@ -173,8 +173,8 @@ Public Class HardwareTrigger
         ' only applies to start triggers.
         Dim timeoutMilliseconds As UInteger = 0UI
         ' Same test as StartTriggerEnabled, so keep the two in step.
-        Dim isAutoTrigOn As Boolean = (_hardwareTriggerEnable.HWTriggerStartRisingEdge <> 0UI) OrElse (_hardwareTriggerEnable.HWTriggerStartFallingEdge <> 0UI)
-        If isAutoTrigOn Then
+        Dim isStartTriggerEnabled As Boolean = (_hardwareTriggerEnable.HWTriggerStartRisingEdge <> 0UI) OrElse (_hardwareTriggerEnable.HWTriggerStartFallingEdge <> 0UI)
+        If isStartTriggerEnabled Then
             ' UInteger.MaxValue (&HFFFFFFFF) has the same bits as -1, GALLETEC_INFINITE_TIMEOUT.
             ' Example: with a rising edge set and a 5000 ms timeout, UseTriggerTimeout True gives
             ' 5000, and False gives 4294967295.
