@@ -46,17 +46,17 @@ Public Class GalletecCommon
 	''' </summary>
 	Private Shared ReadOnly _moduleTypeNames As Dictionary(Of UInteger, String) =
 		New Dictionary(Of UInteger, String) From {
-			{&H30002UI, "DIO"},
-			{&H30001UI, "DO"},
-			{&H30000UI, "DI"},
-			{&H30003UI, "Counter"},
-			{&H30004UI, "External Interrupt"},
-			{&H30005UI, "AI"},
-			{&H30006UI, "AO"},
-			{&H30007UI, "I2C"},
-			{&H30008UI, "PWM"},
-			{&H30009UI, "FIN"},
-			{&H3000AUI, "I2SO"}
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DIO, "DIO"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DO, "DO"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DI, "DI"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_CNTR, "Counter"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_EXTINT, "External Interrupt"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_AI, "AI"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_AO, "AO"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_I2C, "I2C"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_PWM, "PWM"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_FIN, "FIN"},
+			{CYNOTEC.Boards.GalletecConstants.GALLETEC_MODULE_TYPE_I2SO, "I2SO"}
 		}
 
 	''' <summary>

@@ -26,13 +26,13 @@ Friend Class ModuleLocator
 		Dim numberOfModules As UInteger ' number of modules detected in a board
 
 		_galletecOpenError = OpenGalletecDriver()
-		If _galletecOpenError = 0UI Then
+		If _galletecOpenError = Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 			Dim numberOfBoards As UInteger = GetNumberOfBoards()
 			Dim boardIndex As UInteger = 0
 			' A failure on one board is reported and the scan moves on to the next board.
 			While boardIndex < numberOfBoards
 				Dim galletecError = Boards.GalletecDriver.galletecGetNumberOfModules(boardIndex, numberOfModules)
-				If galletecError <> 0UI Then
+				If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 					SetFunctionErrorInfo(NameOf(Boards.GalletecDriver.galletecGetNumberOfModules), galletecError)
 					' The index must be advanced before Continue While, or the loop would retry
 					' the same board forever.
@@ -54,30 +54,28 @@ Friend Class ModuleLocator
 
 		While moduleIndex < numberOfModules
 			galletecError = Boards.GalletecDriver.galletecGetModuleType(boardIndex, moduleIndex, moduleType)
-			If galletecError <> 0UI Then
+			If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 				SetFunctionErrorInfo(NameOf(Boards.GalletecDriver.galletecGetModuleType), galletecError)
 				moduleIndex += 1UI
 				Continue While
 			End If
-			' These are the module types named "DI" and "DIO" in GalletecCommon's type table; all other
-			' types are skipped.
-			If moduleType = &H30000UI OrElse moduleType = &H30002UI Then
+			If moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DI OrElse moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DIO Then
 				If boardName Is Nothing Then
 					' The board name is read at most once per board, and only when the board has a
 					' DI or DIO module.
 					boardName = GetBoardName(boardIndex)
 				End If
-				If moduleType = &H30000UI Then
+				If moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DI Then
 					galletecError = GetDIModuleInfo(boardName, boardIndex, moduleIndex)
-					If galletecError <> 0 Then
+					If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 						' The index must be advanced before Continue While, or the loop would
 						' never end.
 						moduleIndex += 1UI
 						Continue While
 					End If
-				ElseIf moduleType = &H30002UI Then
+				ElseIf moduleType = Boards.GalletecConstants.GALLETEC_MODULE_TYPE_DIO Then
 					galletecError = GetDIOModuleInfo(boardName, boardIndex, moduleIndex)
-					If galletecError <> 0 Then
+					If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 						moduleIndex += 1UI
 						Continue While
 					End If
@@ -91,27 +89,27 @@ Friend Class ModuleLocator
 	Private Function GetDIModuleInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger) As UInteger
 		Dim galletecError As UInteger
 
-		Dim generalModuleInfo = New Boards.GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
-		Dim modulePropertySwitches = New Boards.GalletecDriver.ADQDIModuleInfo(&H40001UI)
-		Dim specificModuleInfoPtr = Marshal.AllocHGlobal(CInt(modulePropertySwitches.Size))
-		' The preset switch structure is copied into unmanaged memory first, so the driver
+		Dim generalModuleInfo = New Boards.GalletecDriver.GALLETECGeneralModuleInfo(Boards.GalletecDriver.GALLETECGeneralModuleInfo_ID)
+		Dim diModuleInfo = New Boards.GalletecDriver.ADQDIModuleInfo(Boards.GalletecDriver.ADQDIModuleInfo_ID)
+		Dim specificModuleInfoPtr = Marshal.AllocHGlobal(CInt(diModuleInfo.Size))
+		' The DI module info structure is copied into unmanaged memory first, so the driver
 		' receives it and fills in the same buffer.
-		Marshal.StructureToPtr(modulePropertySwitches, specificModuleInfoPtr, False)
+		Marshal.StructureToPtr(diModuleInfo, specificModuleInfoPtr, False)
 		Dim actualReadSize As UInteger
-		galletecError = Boards.GalletecDriver.galletecGetModuleInfo(boardIndex, moduleIndex, generalModuleInfo, modulePropertySwitches.Size, specificModuleInfoPtr, actualReadSize)
+		galletecError = Boards.GalletecDriver.galletecGetModuleInfo(boardIndex, moduleIndex, generalModuleInfo, diModuleInfo.Size, specificModuleInfoPtr, actualReadSize)
 		' The buffer is read back before it is freed, even when the call failed.
-		modulePropertySwitches = CType(Marshal.PtrToStructure(specificModuleInfoPtr, GetType(Boards.GalletecDriver.ADQDIModuleInfo)),
+		diModuleInfo = CType(Marshal.PtrToStructure(specificModuleInfoPtr, GetType(Boards.GalletecDriver.ADQDIModuleInfo)),
 									   Boards.GalletecDriver.ADQDIModuleInfo)
 		Marshal.FreeHGlobal(specificModuleInfoPtr)
 
-		If galletecError <> 0 Then
+		If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 			SetFunctionErrorInfo(NameOf(Boards.GalletecDriver.galletecGetModuleInfo), galletecError)
 			Return galletecError
 		End If
 
 		' Only modules with a clock-controlled clock type are offered.
 		If IsClockControlledModule(generalModuleInfo.ClockType) Then
-			_modules.Add(New DigitalInputModule(boardName, boardIndex, moduleIndex, generalModuleInfo, modulePropertySwitches.PortWidthBits))
+			_modules.Add(New DigitalInputModule(boardName, boardIndex, moduleIndex, generalModuleInfo, diModuleInfo.PortWidthBits))
 		End If
 
 		Return galletecError
@@ -120,23 +118,23 @@ Friend Class ModuleLocator
 	Private Function GetDIOModuleInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger) As UInteger
 		Dim galletecError As UInteger
 
-		Dim generalModuleInfo = New Boards.GalletecDriver.GALLETECGeneralModuleInfo(&H30001UI)
-		Dim modulePropertySwitches = New Boards.GalletecDriver.ADQDIOModuleInfo(&H40000UI)
-		Dim specificModuleInfoPtr = Marshal.AllocHGlobal(CInt(modulePropertySwitches.Size))
-		Marshal.StructureToPtr(modulePropertySwitches, specificModuleInfoPtr, False)
+		Dim generalModuleInfo = New Boards.GalletecDriver.GALLETECGeneralModuleInfo(Boards.GalletecDriver.GALLETECGeneralModuleInfo_ID)
+		Dim dioModuleInfo = New Boards.GalletecDriver.ADQDIOModuleInfo(Boards.GalletecDriver.ADQDIOModuleInfo_ID)
+		Dim specificModuleInfoPtr = Marshal.AllocHGlobal(CInt(dioModuleInfo.Size))
+		Marshal.StructureToPtr(dioModuleInfo, specificModuleInfoPtr, False)
 		Dim actualReadSize As UInteger
-		galletecError = Boards.GalletecDriver.galletecGetModuleInfo(boardIndex, moduleIndex, generalModuleInfo, modulePropertySwitches.Size, specificModuleInfoPtr, actualReadSize)
-		modulePropertySwitches = CType(Marshal.PtrToStructure(specificModuleInfoPtr, GetType(Boards.GalletecDriver.ADQDIOModuleInfo)),
+		galletecError = Boards.GalletecDriver.galletecGetModuleInfo(boardIndex, moduleIndex, generalModuleInfo, dioModuleInfo.Size, specificModuleInfoPtr, actualReadSize)
+		dioModuleInfo = CType(Marshal.PtrToStructure(specificModuleInfoPtr, GetType(Boards.GalletecDriver.ADQDIOModuleInfo)),
 									   Boards.GalletecDriver.ADQDIOModuleInfo)
 		Marshal.FreeHGlobal(specificModuleInfoPtr)
 
-		If galletecError <> 0 Then
+		If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 			SetFunctionErrorInfo(NameOf(Boards.GalletecDriver.galletecGetModuleInfo), galletecError)
 			Return galletecError
 		End If
 
 		If IsClockControlledModule(generalModuleInfo.ClockType) Then
-			_modules.Add(New DigitalInputModule(boardName, boardIndex, moduleIndex, generalModuleInfo, modulePropertySwitches.PortWidthBits))
+			_modules.Add(New DigitalInputModule(boardName, boardIndex, moduleIndex, generalModuleInfo, dioModuleInfo.PortWidthBits))
 		End If
 
 		Return galletecError
@@ -144,15 +142,15 @@ Friend Class ModuleLocator
 
 	Private Function IsClockControlledModule(clockType As UInteger) As Boolean
 		' Only these two clock types count as clock-controlled.
-		Return clockType = &H80002UI OrElse
-			   clockType = &H80001UI
+		Return clockType = Boards.GalletecConstants.GALLETEC_CLOCK_TYPE_HARDWARE OrElse
+			   clockType = Boards.GalletecConstants.GALLETEC_CLOCK_TYPE_SOFTWARE
 	End Function
 
 	Private Function GetBoardName(boardIndex As UInteger) As String
 		' board info structure
-		Dim boardInfo = New Boards.GalletecDriver.GALLETECBoardInfo(&H20001UI)
+		Dim boardInfo = New Boards.GalletecDriver.GALLETECBoardInfo(Boards.GalletecDriver.GALLETECBoardInfo_ID)
 		Dim galletecError As UInteger = Boards.GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
-		If galletecError <> 0UI Then
+		If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 			SetFunctionErrorInfo(NameOf(Boards.GalletecDriver.galletecGetBoardInfo), galletecError)
 			' On failure an empty name is used for all modules of this board.
 			Return ""
@@ -165,7 +163,7 @@ Friend Class ModuleLocator
 	' galletecOpen
 	Private Function OpenGalletecDriver() As UInteger
 		Dim galletecError = Boards.GalletecDriver.galletecOpen()
-		If galletecError <> 0UI Then
+		If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 			SetFunctionErrorInfo(NameOf(Boards.GalletecDriver.galletecOpen), galletecError)
 		End If
 		Return galletecError
@@ -173,7 +171,7 @@ Friend Class ModuleLocator
 
 	' galletecClose
 	Public Sub CloseGalletecDriver()
-		If _galletecOpenError = 0UI Then
+		If _galletecOpenError = Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 			Boards.GalletecDriver.galletecClose()
 			' Resetting the field makes a second close call do nothing.
 			_galletecOpenError = GalletecCommon.NotOpen
@@ -184,7 +182,7 @@ Friend Class ModuleLocator
 	Private Function GetNumberOfBoards() As UInteger
 		Dim numberOfBoards As UInteger
 		Dim galletecError = Boards.GalletecDriver.galletecGetNumberOfBoards(numberOfBoards)
-		If galletecError <> 0UI Then
+		If galletecError <> Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
 			SetFunctionErrorInfo(NameOf(Boards.GalletecDriver.galletecGetNumberOfBoards), galletecError)
 			' Returning zero makes the board scan do nothing.
 			Return 0

@@ -24,7 +24,7 @@ Public Class FormMain
         Try
             'Initialize locator
             _cntr8254Modules = New List(Of Counter8254Modules)
-            _moduleLocator = New ModuleLocator(_cntr8254Modules, 196611UI,
+            _moduleLocator = New ModuleLocator(_cntr8254Modules, GALLETEC_MODULE_TYPE_CNTR,
                                                AddressOf OnModuleInfoTextChanged)
             _moduleLocator.FindGalletecModules()
 
@@ -239,12 +239,12 @@ Public Class FormMain
     End Sub
 
     Private Function ReadCounter(ByVal counter As CounterModule, ByVal counterUI As CounterUI) As UInteger
-        Dim startValue As UInteger = 0UI
-        ' The value read arrives in startValue. It is shown only when the call returns 0.
+        Dim counterValue As UInteger = 0UI
+        ' The value read arrives in counterValue. It is shown only when the call returns 0.
         ' Otherwise the text box shows the error code instead.
-        Dim galletecError As UInteger = counter.ReadSingle(startValue)
-        If galletecError = 0 Then
-            counterUI.TxtBoxCounterValue.Text = startValue.ToString()
+        Dim galletecError As UInteger = counter.ReadSingle(counterValue)
+        If galletecError = GalletecCommon.GALLETEC_EOK Then
+            counterUI.TxtBoxCounterValue.Text = counterValue.ToString()
         Else
             counterUI.TxtBoxCounterValue.Text = "Error " + galletecError.ToString()
         End If

@@ -32,7 +32,7 @@ Public Class ModuleLocator
 #Region "Member Functions"
     Private Function OpenGalletecDriver() As UInteger
         Dim galletecError As UInteger = galletecOpen()
-        If galletecError <> 0 Then
+        If galletecError <> GalletecCommon.GALLETEC_EOK Then
             SetFunctionErrorInfo("galletecOpen", galletecError)
         End If
         Return galletecError
@@ -42,7 +42,7 @@ Public Class ModuleLocator
     Public Sub CloseGalletecDriver()
         ' The driver is closed only after a successful open, and the flag is reset so a second
         ' call does nothing.
-        If _galletecOpenError = 0 Then
+        If _galletecOpenError = GalletecCommon.GALLETEC_EOK Then
             galletecClose()
             _galletecOpenError = GalletecCommon.NotOpen
         End If
@@ -51,7 +51,7 @@ Public Class ModuleLocator
     Private Function GetNumberOfBoards() As UInteger
         Dim numBoards As UInteger
         Dim galletecError As UInteger = galletecGetNumberOfBoards(numBoards)
-        If galletecError <> 0 Then
+        If galletecError <> GalletecCommon.GALLETEC_EOK Then
             SetFunctionErrorInfo("galletecGetNumberOfBoards", galletecError)
             ' On failure, no boards are scanned.
             numBoards = 0
@@ -61,13 +61,13 @@ Public Class ModuleLocator
 
     Public Sub FindGalletecModules()
         _galletecOpenError = OpenGalletecDriver()
-        If _galletecOpenError = 0 Then
+        If _galletecOpenError = GalletecCommon.GALLETEC_EOK Then
             Dim numberOfBoards As UInteger = GetNumberOfBoards()
             Dim boardIndex As UInteger = 0
             While boardIndex < numberOfBoards
                 Dim numberOfSearchedModules As UInteger
                 Dim galletecError As UInteger = galletecGetNumberOfModules(boardIndex, numberOfSearchedModules)
-                If galletecError <> 0 Then
+                If galletecError <> GalletecCommon.GALLETEC_EOK Then
                     ' An error on one board is reported and the next board is still scanned.
                     SetFunctionErrorInfo("galletecGetNumberOfModules", galletecError)
                 Else
@@ -87,13 +87,13 @@ Public Class ModuleLocator
         While moduleIndex < numberOfModules
             Dim moduleTypeWithSpecificVersion As UInteger
             galletecError = galletecGetModuleType(boardIndex, moduleIndex, moduleTypeWithSpecificVersion)
-            If galletecError <> 0 Then
+            If galletecError <> GalletecCommon.GALLETEC_EOK Then
                 SetFunctionErrorInfo("galletecGetModuleType", galletecError)
                 Exit While
             Else
-                ' Only modules whose type matches both the requested type and this fixed value
+                ' Only modules whose type matches both the requested type and GALLETEC_MODULE_TYPE_CNTR
                 ' become counters. Other modules can still close an open group below.
-                If moduleTypeWithSpecificVersion = _moduleType AndAlso moduleTypeWithSpecificVersion = 196611UI Then
+                If moduleTypeWithSpecificVersion = _moduleType AndAlso moduleTypeWithSpecificVersion = GALLETEC_MODULE_TYPE_CNTR Then
                     ' The board name is fetched once, at the first matching module. If that lookup
                     ' returned empty, it is tried again at the next match.
                     If String.IsNullOrEmpty(boardName) Then
@@ -136,8 +136,8 @@ Public Class ModuleLocator
     End Function
 
     Private Function GetCounterModule(boardIndex As UInteger, moduleIndex As UInteger) As CounterModule
-        Dim generalInfo As New GALLETECGeneralModuleInfo(196609UI)
-        Dim moduleInfo As New ADQCNTRModuleInfo(327680UI)
+        Dim generalInfo As New GALLETECGeneralModuleInfo(GALLETECGeneralModuleInfo_ID)
+        Dim moduleInfo As New ADQCNTRModuleInfo(ADQCNTRModuleInfo_ID)
 
         ' Allocate unmanaged memory for module info structure
         Dim moduleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(moduleInfo.Size))
@@ -149,10 +149,10 @@ Public Class ModuleLocator
         moduleInfo = DirectCast(Marshal.PtrToStructure(moduleInfoPtr, GetType(ADQCNTRModuleInfo)), ADQCNTRModuleInfo)
         ' The buffer is freed before the error check, so both return paths release it.
         Marshal.FreeHGlobal(moduleInfoPtr)
-        If galletecError <> 0 Then
+        If galletecError <> GalletecCommon.GALLETEC_EOK Then
             SetFunctionErrorInfo("galletecGetModuleInfo", galletecError)
             Return Nothing
-        ElseIf moduleInfo.CounterType <> 589824UI Then
+        ElseIf moduleInfo.CounterType <> GALLETEC_CNTR_TYPE_8254 Then
             UpdateInfoText(String.Format("Board {0}, Module {1}, counter type is not supported.", boardIndex, moduleIndex))
             Return Nothing
         End If
@@ -161,9 +161,9 @@ Public Class ModuleLocator
 
     Private Function GetBoardName(boardIndex As UInteger) As String
         Dim boardName As String = String.Empty
-        Dim boardInfo As New GALLETECBoardInfo(131073UI)
+        Dim boardInfo As New GALLETECBoardInfo(GALLETECBoardInfo_ID)
         Dim galletecError As UInteger = galletecGetBoardInfo(boardIndex, boardInfo)
-        If galletecError = 0 Then
+        If galletecError = GalletecCommon.GALLETEC_EOK Then
             boardName = boardInfo.BoardName
         End If
         Return boardName

@@ -65,8 +65,8 @@ Public Class Board
     End Sub
 
     Private Sub FillTTLVoltageLevels(ttlVoltageLevel As UInteger)
-        AddVoltageLevel(ttlVoltageLevel, 1UI)
-        AddVoltageLevel(ttlVoltageLevel, 2UI)
+        AddVoltageLevel(ttlVoltageLevel, GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_LOW)
+        AddVoltageLevel(ttlVoltageLevel, GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_HIGH)
     End Sub
 
     Private Sub AddVoltageLevel(ttlVoltageLevel As UInteger, voltageConstant As UInteger)

@@ -157,9 +157,9 @@ Public Class FormMain
             ' RbtnFactory is checked by default. The same ID is passed on to GetAdjustmentText for
             ' the log line.
             If RbtnFactory.Checked Then
-                SetAnalogCalibration(458752UI)
+                SetAnalogCalibration(CYNOTEC.Boards.GalletecDriver.GALLETEC_ANALOG_CALIBRATION_ENABLE_FACTORY)
             ElseIf RbtnUser.Checked Then
-                SetAnalogCalibration(458753UI)
+                SetAnalogCalibration(CYNOTEC.Boards.GalletecDriver.GALLETEC_ANALOG_CALIBRATION_ENABLE_USER)
             End If
         End If
     End Sub

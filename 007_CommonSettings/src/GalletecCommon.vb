@@ -12,20 +12,20 @@ Public Class GalletecCommon
 
     Private Shared ReadOnly _moduleTypeTexts As New Dictionary(Of UInt32, String) From _
             {
-                {196613UI, "AI"}, _
-                {196614UI, "AO"}
+                {CYNOTEC.Boards.GalletecDriver.GALLETEC_MODULE_TYPE_ANALOG_INPUT, "AI"}, _
+                {CYNOTEC.Boards.GalletecDriver.GALLETEC_MODULE_TYPE_ANALOG_OUTPUT, "AO"}
             }
 
     Private Shared ReadOnly _calibrationTexts As New Dictionary(Of UInt32, String) From _
             {
-                {458752UI, "Factory"}, _
-                {458753UI, "User"}
+                {CYNOTEC.Boards.GalletecDriver.GALLETEC_ANALOG_CALIBRATION_ENABLE_FACTORY, "Factory"}, _
+                {CYNOTEC.Boards.GalletecDriver.GALLETEC_ANALOG_CALIBRATION_ENABLE_USER, "User"}
             }
 
     Private Shared ReadOnly _voltageTexts As New Dictionary(Of UInt32, String) From _
             {
-                {2UI, String.Format("{0:0.0} V", 5.0)}, _
-                {1UI, String.Format("{0:0.0} V", 3.3)}
+                {CYNOTEC.Boards.GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_HIGH, String.Format("{0:0.0} V", 5.0)}, _
+                {CYNOTEC.Boards.GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_LOW, String.Format("{0:0.0} V", 3.3)}
             }
 
     Public Shared Function GetAdjustmentText(adjustmentId As UInt32) As String

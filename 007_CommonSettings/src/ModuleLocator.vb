@@ -31,7 +31,7 @@ Public Class ModuleLocator
             Dim boardApiRetValue As UInteger
             Dim boardIndex As UInteger = 0
             While boardIndex < numberOfBoards
-                Dim boardInfo As New GALLETECBoardInfo(&H20001UI)
+                Dim boardInfo As New GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
                 boardApiRetValue = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
                 If boardApiRetValue <> 0 Then
                     'Board not found
@@ -99,11 +99,11 @@ Public Class ModuleLocator
 
             ' Only these two type codes are taken as analog modules; codes other than these and
             ' the digital input code are skipped without a message.
-            If moduleType = &H30005UI OrElse
-                            moduleType = &H30006UI Then
+            If moduleType = GalletecDriver.GALLETEC_MODULE_TYPE_ANALOG_INPUT OrElse
+                            moduleType = GalletecDriver.GALLETEC_MODULE_TYPE_ANALOG_OUTPUT Then
                 'Analog module found and added to list
                 AddAnalogModule(boardName, boardIndex, moduleIndex, moduleType)
-            ElseIf moduleType = &H30000UI Then
+            ElseIf moduleType = GalletecDriver.GALLETEC_MODULE_TYPE_DIGITAL_INPUT Then
                 moduleApiRetValue = GetDiModuleInfo(boardName, boardIndex, moduleIndex)
                 If moduleApiRetValue <> 0 Then
                     moduleIndex += 1
@@ -121,8 +121,8 @@ Public Class ModuleLocator
     End Sub
 
     Private Function GetDiModuleInfo(boardName As String, boardIndex As UInteger, moduleIndex As UInteger) As UInteger
-        Dim generalModuleInfo As New GALLETECGeneralModuleInfo(&H30001UI)
-        Dim tempDiModuleInfo As New ADQDIModuleInfo(&H40001UI)
+        Dim generalModuleInfo As New GALLETECGeneralModuleInfo(GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim tempDiModuleInfo As New ADQDIModuleInfo(GalletecDriver.ADQDIModuleInfo_ID)
         Dim diModuleInfoPtr As IntPtr = Marshal.AllocHGlobal(CInt(tempDiModuleInfo.Size))
         ' The buffer is freshly allocated and holds no earlier structure, so nothing is released
         ' first.

@@ -468,7 +468,7 @@ Public Class MainViewModel
     End Sub
 
     Private Sub AppendInfoValuesWritten(ByVal galletecError As UInteger)
-        If galletecError = 0 Then
+        If galletecError = CYNOTEC.Boards.GalletecErrors.GALLETEC_ERROR_NONE Then
             AppendInfoText("Values written to internal data buffer")
         Else
             AppendInfoText(String.Format("Error: Function galletecWriteBuffer returned error number: 0x{0:X}", galletecError))
@@ -486,9 +486,7 @@ Public Class MainViewModel
     ''' module.
     ''' </summary>
     Private Sub Worker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
-        Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
-        Dim arg As Object = e.Argument
-        Dim workModule As DigitalModule = CType(arg, DigitalModule)
+        Dim workModule As DigitalModule = CType(e.Argument, DigitalModule)
         workModule.WriteBuffer()
         e.Result = workModule
     End Sub

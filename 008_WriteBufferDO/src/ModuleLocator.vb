@@ -194,20 +194,20 @@ Public Class ModuleLocator
     ''' <returns>GALLETEC_ERROR_NONE on success or any other value on error</returns>
     Private Function GetDoModuleInfo(boardIndex As UInteger, moduleIndex As UInteger) As UInteger
         ' Allocate memory for module info and store struct there
-        Dim generalModuleInfo As New GalletecDriver.GALLETECGeneralModuleInfo(GalletecConstants.GALLETEC_MODULE_TYPE_DO)
-        Dim doModuleInfo As New GalletecDriver.ADQDOModuleInfo(GalletecConstants.GALLETEC_DIO_INPUT)
+        Dim generalModuleInfo As New GalletecDriver.GALLETECGeneralModuleInfo(GalletecDriver.GALLETECGeneralModuleInfo_ID)
+        Dim doModuleInfo As New GalletecDriver.ADQDOModuleInfo(GalletecDriver.ADQDOModuleInfo_ID)
         ' The driver writes into an unmanaged buffer of doModuleInfo.Size bytes, so the structure
         ' is copied there first and read back afterwards.
         Dim ptr As IntPtr = Marshal.AllocHGlobal(CInt(doModuleInfo.Size))
         ' False because the memory is freshly allocated and holds no earlier structure to release.
         Marshal.StructureToPtr(doModuleInfo, ptr, False)
 
-        Dim unnecessaryVariable As UInteger
+        Dim infoSize As UInteger
 
         Dim rc As UInteger = GalletecDriver.galletecGetModuleInfo(boardIndex, moduleIndex,
                                                         generalModuleInfo,
                                                         doModuleInfo.Size, ptr,
-                                                        unnecessaryVariable)
+                                                        infoSize)
 
         ' Go to value
         doModuleInfo = CType(Marshal.PtrToStructure(ptr, GetType(GalletecDriver.ADQDOModuleInfo)),
@@ -251,20 +251,20 @@ Public Class ModuleLocator
     Private Function GetDioModuleInfo(boardIndex As UInteger, moduleIndex As UInteger) As UInteger
         ' Allocate memory for module info and store struct there
         Dim generalModuleInfo As GalletecDriver.GALLETECGeneralModuleInfo _
-            = New GalletecDriver.GALLETECGeneralModuleInfo(GalletecConstants.GALLETEC_MODULE_TYPE_DO)
+            = New GalletecDriver.GALLETECGeneralModuleInfo(GalletecDriver.GALLETECGeneralModuleInfo_ID)
 
-        Dim dioModuleInfo As New GalletecDriver.ADQDIOModuleInfo(GalletecConstants.GALLETEC_DIO_INPUT)
+        Dim dioModuleInfo As New GalletecDriver.ADQDIOModuleInfo(GalletecDriver.ADQDIOModuleInfo_ID)
 
         ' Same buffer handling as in GetDoModuleInfo, sized for the DIO structure.
         Dim ptr As IntPtr = Marshal.AllocHGlobal(CInt(dioModuleInfo.Size))
         Marshal.StructureToPtr(dioModuleInfo, ptr, False)
 
-        Dim unusedVariable As UInteger
+        Dim infoSize As UInteger
 
         Dim rc As UInteger = GalletecDriver.galletecGetModuleInfo(boardIndex, moduleIndex,
                                                         generalModuleInfo,
                                                         dioModuleInfo.Size, ptr,
-                                                        unusedVariable)
+                                                        infoSize)
 
         ' Go to value
         dioModuleInfo = CType(Marshal.PtrToStructure(ptr, GetType(GalletecDriver.ADQDIOModuleInfo)),
@@ -283,7 +283,7 @@ Public Class ModuleLocator
             Dim boardName As String = GetBoardName(boardIndex)
 
             ' Create a new module object
-            Dim doModule As DigitalModule = New DigitalModule(
+            Dim dioModule As DigitalModule = New DigitalModule(
                     boardName,
                     boardIndex,
                     moduleIndex,
@@ -291,7 +291,7 @@ Public Class ModuleLocator
                     dioModuleInfo.PortWidthBits)
 
             ' Add module to list
-            _digitalModules.Add(doModule)
+            _digitalModules.Add(dioModule)
         End If
 
         Return rc
@@ -317,7 +317,7 @@ Public Class ModuleLocator
     Private Function GetBoardName(boardIndex As UInteger) As String
         ' Stays empty when galletecGetBoardInfo fails; the module is still listed, under an empty name.
         Dim boardName As String = String.Empty
-        Dim boardInfo As New GalletecDriver.GALLETECBoardInfo(GalletecConstants.ADO_QUERY_MODULE_TYPE)
+        Dim boardInfo As New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
         Dim rc As UInteger = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
         If rc = GalletecErrors.GALLETEC_ERROR_NONE Then
             boardName = boardInfo.BoardName

@@ -26,9 +26,9 @@ Public Class CommonSettingsTests
     Public Sub TTLVoltageOfTheBoardIsSetAndReadBack()
         Dim board = Assert.Single(_boards)
         Assert.Equal("GALLETEC-SB16, Board 0", board.BoardName)
-        Assert.Equal({1UI, 2UI}, board.VoltageLevels.Select(Function(p) p.Key))
+        Assert.Equal({CommonSettings.CYNOTEC.Boards.GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_LOW, CommonSettings.CYNOTEC.Boards.GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_HIGH}, board.VoltageLevels.Select(Function(p) p.Key))
         Dim voltage As UInteger
-        For Each level In {2UI, 1UI}
+        For Each level In {CommonSettings.CYNOTEC.Boards.GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_HIGH, CommonSettings.CYNOTEC.Boards.GalletecDriver.GALLETEC_BOARD_TTL_VOLTAGE_LOW}
             Assert.True(board.SetTTLVoltage(level))
             Assert.True(board.GetTTLVoltage(voltage))
             Assert.Equal(level, voltage)
@@ -43,10 +43,10 @@ Public Class CommonSettingsTests
                      _aiModules.Select(Function(m) m.ModuleName))
         Dim calibration As UInteger
         For Each analogModule In _aiModules
-            Assert.True(analogModule.SetSelectedCalibration(&H70001UI))
+            Assert.True(analogModule.SetSelectedCalibration(CommonSettings.CYNOTEC.Boards.GalletecDriver.GALLETEC_ANALOG_CALIBRATION_ENABLE_USER))
             Assert.True(analogModule.GetSelectedCalibration(calibration))
             Assert.Equal("User", GalletecCommon.GetAdjustmentText(calibration))
-            Assert.True(analogModule.SetSelectedCalibration(&H70000UI))
+            Assert.True(analogModule.SetSelectedCalibration(CommonSettings.CYNOTEC.Boards.GalletecDriver.GALLETEC_ANALOG_CALIBRATION_ENABLE_FACTORY))
             Assert.True(analogModule.GetSelectedCalibration(calibration))
             Assert.Equal("Factory", GalletecCommon.GetAdjustmentText(calibration))
             Assert.True(analogModule.Reset())

@@ -41,8 +41,8 @@ Public Class WriteBufferDOTests
         Dim actual As Double
         Dim values(CInt(n) - 1) As UInteger
         Dim returned As UInteger
-        Assert.Equal(0UI, GalletecDriver.galletecSetFrequency(0, 0, frequency, actual))
-        Assert.Equal(0UI, GalletecDriver.galletecReadBuffer(0, 0, n, values, returned))
+        Assert.Equal(GalletecErrors.GALLETEC_ERROR_NONE, GalletecDriver.galletecSetFrequency(0, 0, frequency, actual))
+        Assert.Equal(GalletecErrors.GALLETEC_ERROR_NONE, GalletecDriver.galletecReadBuffer(0, 0, n, values, returned))
         Assert.Equal(n, returned)
         Return values
     End Function
@@ -65,7 +65,7 @@ Public Class WriteBufferDOTests
         m.Values = New CountUpValueGenerator().GenerateValues(m.PortWidthBits, m.NumberOfValues, True)
         Assert.Equal(8 * 100100 / 10000000.0, m.GetSecondsToWait(), 9)
         m.WriteBuffer()
-        Assert.Equal(0UI, m.GalletecError)
+        Assert.Equal(GalletecErrors.GALLETEC_ERROR_NONE, m.GalletecError)
         Assert.Equal(8UI, m.NumberOfValuesWritten)
         Assert.True(m.GetModuleStatus())
         Dim once As UInteger() = {0, 1, 2, 3, 4, 5, 6, 0}
@@ -98,16 +98,16 @@ Public Class WriteBufferDOTests
 
         Dim dio = Configured(1, 1000)
         Dim direction As UInteger
-        Assert.Equal(0UI, GalletecDriver.galletecDIOGetDirection(0, 2, direction))
+        Assert.Equal(GalletecErrors.GALLETEC_ERROR_NONE, GalletecDriver.galletecDIOGetDirection(0, 2, direction))
         Assert.Equal(GalletecConstants.GALLETEC_DIO_OUTPUT, direction)
         dio.Values = {&H8000UI}
         dio.WriteBuffer()
         Thread.Sleep(10)
         Dim port As UInteger
-        Assert.Equal(0UI, GalletecDriver.galletecReadSingle(0, 2, port))
+        Assert.Equal(GalletecErrors.GALLETEC_ERROR_NONE, GalletecDriver.galletecReadSingle(0, 2, port))
         Assert.Equal(&H8000UI, port)
         dio.ResetModule()
-        Assert.Equal(0UI, GalletecDriver.galletecDIOGetDirection(0, 2, direction))
+        Assert.Equal(GalletecErrors.GALLETEC_ERROR_NONE, GalletecDriver.galletecDIOGetDirection(0, 2, direction))
         Assert.Equal(GalletecConstants.GALLETEC_DIO_INPUT, direction)
         Assert.Empty(_log)
     End Sub

@@ -377,7 +377,7 @@ Namespace DIReadContinuous.CYNOTEC
             ' The driver returns the rate it actually uses, which can differ from the desired one.
             ' All later sizing uses that actual rate.
             Dim galletecError As UInteger = GalletecDriver.galletecSetFrequency(BoardIndex, ModuleIndex, DesiredFrequency, actualFreq)
-            If galletecError <> 0 Then
+            If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 Throw New ApplicationException(String.Format("API-function galletecSetFrequency returned Error number: 0x{0:X}", galletecError))
             End If
             _actualSampleFrequency = actualFreq
@@ -445,7 +445,7 @@ Namespace DIReadContinuous.CYNOTEC
 
             ' Stop acquisition
             Dim galletecError As UInteger = GalletecDriver.galletecStop(BoardIndex, ModuleIndex)
-            If galletecError <> 0 Then
+            If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 SetErrorInfo("galletecStop", galletecError)
             End If
 
@@ -486,7 +486,7 @@ Namespace DIReadContinuous.CYNOTEC
                                                          Nothing, System.IntPtr.Zero)
             ' On failure this returns without galletecStop. Worker_RunWorkerCompleted reports the
             ' failure from _galletecError.
-            If _galletecError <> 0 Then
+            If _galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 _errorFunctionName = "galletecReadContinuousStart"
                 buffer1Handle.Free()
                 buffer2Handle.Free()
@@ -515,13 +515,13 @@ Namespace DIReadContinuous.CYNOTEC
                 ' error are still counted.
                 _totalValuesAcquired += CULng(returnedValues)
 
-                If _galletecError <> 0 Then
+                If _galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                     ' Reaching exactly StopAfterValues turns the error into a normal end. The
                     ' values from this last read are counted but not passed to
                     ' ProcessAcquiredValues.
                     If StopAfterValues > 0 AndAlso _
                        StopAfterValues = _totalValuesAcquired Then
-                        _galletecError = 0
+                        _galletecError = GalletecErrors.GALLETEC_ERROR_NONE
 
                         ' break out of While, continue with completed acquisition
                         Exit Do
@@ -567,7 +567,7 @@ Namespace DIReadContinuous.CYNOTEC
             RaisePropertyChanged(GalletecCommon.PropertyType.UpdateNumberOfValues)
 
             ' update module info
-            If _galletecError <> 0 Then
+            If _galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 SetErrorInfo(_errorFunctionName, _galletecError)
                 RaisePropertyChanged(GalletecCommon.PropertyType.AcquisitionErrorOccurred)
             End If
@@ -649,7 +649,7 @@ Namespace DIReadContinuous.CYNOTEC
         ''' </summary>
         Public Function Reset() As UInteger
             Dim galletecError As UInteger = GalletecDriver.galletecResetModule(BoardIndex, ModuleIndex)
-            If galletecError = 0 Then
+            If galletecError = GalletecErrors.GALLETEC_ERROR_NONE Then
                 UpdateModuleInfo(String.Format("Reset board {0} module {1}", BoardIndex, ModuleIndex))
             Else
                 SetErrorInfo("galletecResetModule", galletecError)
@@ -663,7 +663,7 @@ Namespace DIReadContinuous.CYNOTEC
             If _moduleType = GalletecConstants.GALLETEC_MODULE_TYPE_DIO Then
                 Dim galletecError As UInteger = _
                     GalletecDriver.galletecDIOSetDirection(BoardIndex, ModuleIndex, GalletecConstants.GALLETEC_DIO_INPUT)
-                If galletecError <> 0 Then Throw New ApplicationException( _
+                If galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then Throw New ApplicationException( _
                     String.Format("API-function galletecSetDirection returned Error number: &H{0:X}", galletecError))
 
             End If

@@ -876,7 +876,7 @@ Public NotInheritable Class GalletecDriver
             Me.ModuleType = 0
             Me.IsIRQSource = False
 
-            Me.ClockType = &H80000
+            Me.ClockType = GALLETEC_MODULE_CLOCK_TYPE_FIXED
             Me.ClockBaseFrequencyHz = 0.0
             Me.ClockMinimumDivider = 0
             Me.InternalDataBufferSizeValues = 0
@@ -980,8 +980,6 @@ Public NotInheritable Class GalletecDriver
             Me.IsOptoIsolated = False
             Me.IsTTL = False
             Me.NumberOfFilters = 0
-
-            Dim value As ULong() = New ULong(GALLETEC_MAX_DI_FILTERS) {}
         End Sub
 
         Public Size As UInteger
@@ -1103,8 +1101,6 @@ Public NotInheritable Class GalletecDriver
             Me.SharedDataRate = False
             Me.RangeInfoPerChannel = False
             Me.NumberOfRanges = 0
-
-            Dim value As ADQAIRange() = New ADQAIRange(GALLETEC_MAX_AI_RANGES) {}
         End Sub
 
         Public Size As UInteger
@@ -1139,8 +1135,6 @@ Public NotInheritable Class GalletecDriver
             Me.ID = ID
 
             Me.NumberOfRanges = 0
-
-            Dim value As ADQAORange() = New ADQAORange(GALLETEC_MAX_AO_RANGES) {}
         End Sub
 
         Public Size As UInteger
