@@ -471,7 +471,8 @@ Public Class FormMain
     End Sub
 
     Private Function CheckChanListPerTriggerCondition() As Boolean
-        Return _selectedAiModule.HardwareTrigger.SupportsChannelListPerTrigger _
+        Return _selectedAiModule IsNot Nothing AndAlso _selectedAiModule.HardwareTrigger IsNot Nothing _
+            AndAlso _selectedAiModule.HardwareTrigger.SupportsChannelListPerTrigger _
             AndAlso (chkBoxTriggerStartRisingEdge0.Checked OrElse chkBoxTriggerStartRisingEdge1.Checked _
             OrElse chkBoxTriggerStartFallingEdge0.Checked OrElse chkBoxTriggerStartFallingEdge1.Checked)
     End Function
@@ -731,7 +732,9 @@ Public Class FormMain
             ' Renders into memory as PNG so the chart image can be put on the clipboard as a
             ' bitmap.
             Chart1.SaveImage(imgStream, ChartImageFormat.Png)
-            Clipboard.SetImage(New System.Drawing.Bitmap(imgStream))
+            Using bmp As New System.Drawing.Bitmap(imgStream)
+                Clipboard.SetImage(bmp)
+            End Using
         End Using
     End Sub
 
