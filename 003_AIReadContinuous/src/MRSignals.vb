@@ -202,7 +202,7 @@ Public Class GalletecCommon
 
         Dim output As String = ""
         If (seconds < _oneMicrosecond) Then
-            output = String.Format("{0:0##}ns", seconds * 1000 * 1000 * 1000)
+            output = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0:0.#######}ns", seconds * 1000 * 1000 * 1000)
         ElseIf (seconds < _oneMillisecond) Then
             output = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0:0.#######}µs", seconds * 1000 * 1000)
         ElseIf (seconds < _oneSecond) Then
