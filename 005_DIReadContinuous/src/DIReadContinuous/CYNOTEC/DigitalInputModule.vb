@@ -492,6 +492,7 @@ Namespace DIReadContinuous.CYNOTEC
                 buffer2Handle.Free()
                 Return
             End If
+            Try
             worker.ReportProgress(CInt(GalletecCommon.PropertyType.SoftwareTriggerRequest))
 
             Dim returnedValues As UInteger = 0
@@ -539,12 +540,14 @@ Namespace DIReadContinuous.CYNOTEC
 
             Loop
 
+            Finally
             ' Release handles
             buffer1Handle.Free()
             buffer2Handle.Free()
 
             ' The result is ignored; the error reported is the one kept in _galletecError.
             GalletecDriver.galletecStop(BoardIndex, ModuleIndex)
+            End Try
 
         End Sub
 
@@ -569,6 +572,9 @@ Namespace DIReadContinuous.CYNOTEC
             ' update module info
             If _galletecError <> GalletecErrors.GALLETEC_ERROR_NONE Then
                 SetErrorInfo(_errorFunctionName, _galletecError)
+                RaisePropertyChanged(GalletecCommon.PropertyType.AcquisitionErrorOccurred)
+            ElseIf e.Error IsNot Nothing Then
+                UpdateModuleInfo(e.Error.Message)
                 RaisePropertyChanged(GalletecCommon.PropertyType.AcquisitionErrorOccurred)
             End If
 
