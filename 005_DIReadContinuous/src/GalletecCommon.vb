@@ -112,7 +112,7 @@ Public Class GalletecCommon
 		If (seconds = 0) Then
 			Return "0"
 		ElseIf (seconds < _oneMicrosecond) Then
-			Return String.Format("{0:0##}ns", seconds * 1E+09)
+			Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.#######}ns", seconds * 1E+09)
 		ElseIf (seconds < _oneMillisecond) Then
 			Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0:0.#######}" & ChrW(&HB5) & "s", seconds * 1E+06)
 		ElseIf (seconds < _oneSecond) Then
