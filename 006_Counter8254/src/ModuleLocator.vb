@@ -165,6 +165,8 @@ Public Class ModuleLocator
         Dim galletecError As UInteger = galletecGetBoardInfo(boardIndex, boardInfo)
         If galletecError = GalletecCommon.GALLETEC_EOK Then
             boardName = boardInfo.BoardName
+        Else
+            SetFunctionErrorInfo("galletecGetBoardInfo", galletecError)
         End If
         Return boardName
     End Function
