@@ -68,7 +68,7 @@ Public Class CountUpValueGenerator
         ' Below 32 bits the cycle is 2 to the power of the width. From 32 on it is capped at
         ' UInteger.MaxValue, so a cycle stops one short of the full range.
         If portWidthBits < 32 Then
-            maxValue = CUInt(1 << portWidthBits)
+            maxValue = 1UI << CInt(portWidthBits)
         Else
             maxValue = UInteger.MaxValue
         End If
