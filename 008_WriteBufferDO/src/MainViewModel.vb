@@ -171,9 +171,9 @@ Public Class MainViewModel
                     If String.IsNullOrEmpty(errMsg) Then
                         _selectedModule.DesiredOutputFrequency = doubleValue
                     End If
-                    RaisePropertyChanged("DesiredOutputFrequency")
-                    StartStopWriteBufferCommand.RaiseCanExecuteChanged()
                 End If
+                RaisePropertyChanged("DesiredOutputFrequency")
+                StartStopWriteBufferCommand.RaiseCanExecuteChanged()
             End If
         End Set
     End Property
