@@ -179,7 +179,7 @@ Public Class MainViewModel
         ' Goes through the property so _digitalValue and both texts are recomputed for zero and
         ' the view is notified. If the value is already 0, the setter returns without recomputing.
         PhysicalToWrite = 0
-        _selectedAoRange.CurrentDigitalValue = _digitalValue
+        If _selectedAoRange IsNot Nothing Then _selectedAoRange.CurrentDigitalValue = _digitalValue
 
         AppendInfoText($"Reset board {_selectedModule.BoardIndex}, module {_selectedModule.ModuleIndex}")
     End Sub
@@ -265,7 +265,9 @@ Public Class MainViewModel
             _unitSymbol = _selectedAoRange?.UnitSymbol
             If _selectedAoRange IsNot Nothing Then
                 ' Goes through the DigitalValueText setter, which validates the count against the
-                ' new range and recomputes the physical value, unless the text is already equal.
+                ' new range and recomputes the physical value. The text is cleared first so an
+                ' equal text is not skipped.
+                _digitalValueText = String.Empty
                 DigitalValueText = _selectedAoRange.CurrentDigitalValue.ToString()
             End If
 
