@@ -234,6 +234,7 @@ Public Class FormMain
 
         ' Channel and range comboboxes are filled from 0 in order, so the selected index is the
         ' channel number or range index.
+        If coBoxChannels.SelectedIndex < 0 OrElse coBoxRanges.SelectedIndex < 0 Then Exit Sub
         ReadAnalogValue(_selectedModule, CUInt(coBoxChannels.SelectedIndex), CUInt(coBoxRanges.SelectedIndex))
     End Sub
 
