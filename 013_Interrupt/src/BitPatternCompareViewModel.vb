@@ -117,7 +117,8 @@ Public Class BitPatternCompareViewModel : Inherits ErrorInfoViewModelBase
                 Dim errMsg As String = InputValidation.ValidateHexValue(_portCompareValueText, portCompareValue)
                 If (Not String.IsNullOrEmpty(errMsg)) Then
                     _errorInfo.AddOrUpdate("PortCompareValueText", errMsg)
-                    ' Leaves without raising PropertyChanged for the text or IsInputValid.
+                    ' Leaves without raising PropertyChanged for the text.
+                    NotifyPropertyChanged("IsInputValid")
                     Exit Property
                 Else
                     ' Requires a module to be set at this point.
