@@ -133,6 +133,9 @@ Public Class MainViewModel
                     _irqWaitTimeoutText = GalletecCommon.DefaultIrqWaitTimeoutMilliseconds.ToString()
                 End If
 
+                ' Both branches above put a valid timeout text in place.
+                _errorInfo.Remove("IrqWaitTimeoutText")
+
                 Me.StatusIrqCount = 0
                 Me.StatusTriggerValue = 0
 
