@@ -183,7 +183,7 @@ Public Class GalletecCommon
          ' Each branch scales by the largest unit not exceeding the value. 0.00025 gives
          ' "250µs", 12.5 gives "12.5000000s", and 125.5 gives "02:05.5000000m".
          If seconds < _oneMicrosecond Then
-             sampleTime = String.Format("{0:0##}ns", seconds * 1000 * 1000 * 1000)
+             sampleTime = String.Format(CultureInfo.InvariantCulture, "{0:0.#######}ns", seconds * 1000 * 1000 * 1000)
          ElseIf seconds < _oneMillisecond Then
              sampleTime = String.Format(CultureInfo.InvariantCulture, "{0:0.#######}µs", seconds * 1000 * 1000)
          ElseIf seconds < _oneSecond Then

@@ -213,7 +213,7 @@ Public Class GalletecCommon
             Dim sampleTime = String.Empty
             If seconds < _oneMicrosecond Then
                 ' ns.
-                sampleTime = $"{(seconds * 1000000000):0##}ns"
+                sampleTime = $"{(seconds * 1000000000).ToString("0.#######", CultureInfo.InvariantCulture)}ns"
 
             ElseIf seconds < _oneMillisecond Then
                 ' µs.
