@@ -205,6 +205,8 @@ Public Class ModuleLocator
 
         If galletecError = GalletecErrors.GALLETEC_ERROR_NONE Then
             boardName = boardInfo.BoardName
+        Else
+            SetFunctionErrorInfo("galletecGetBoardInfo", galletecError)
         End If
 
         Return boardName

@@ -164,12 +164,14 @@ Public Class ModuleLocator
     End Function
 
     Private Function GetBoardName(ByVal boardIndex As UInteger) As String
-        ' An empty name is returned when the board info cannot be read, and no error is raised for
-        ' that.
+        ' An empty name is returned when the board info cannot be read, and the error is reported.
         Dim result As String = ""
         Dim boardInfo As New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
-        If GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo) = GalletecDefinitions.GALLETEC_EOK Then
+        Dim galletecError As UInteger = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
+        If galletecError = GalletecDefinitions.GALLETEC_EOK Then
             result = boardInfo.BoardName
+        Else
+            SetFunctionErrorInfo("galletecGetBoardInfo", galletecError)
         End If
         Return result
     End Function

@@ -321,6 +321,8 @@ Public Class ModuleLocator
         Dim rc As UInteger = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
         If rc = GalletecErrors.GALLETEC_ERROR_NONE Then
             boardName = boardInfo.BoardName
+        Else
+            SetFunctionErrorInfo("galletecGetBoardInfo", rc)
         End If
 
         Return boardName

@@ -103,9 +103,11 @@ Public Class ModuleLocator
     ''' </summary>
     Private Function GetBoardName(boardIndex As UInteger) As String
         Dim boardInfo As New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
-        If GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo) = GalletecErrors.GALLETEC_ERROR_NONE Then
+        Dim galletecError As UInteger = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
+        If galletecError = GalletecErrors.GALLETEC_ERROR_NONE Then
             Return boardInfo.BoardName
         End If
+        SetFunctionErrorInfo("galletecGetBoardInfo", galletecError)
         Return String.Empty
     End Function
 

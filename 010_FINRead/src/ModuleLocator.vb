@@ -115,6 +115,8 @@ Public Class ModuleLocator
         Dim galletecError = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
         If (galletecError = GalletecErrors.GALLETEC_ERROR_NONE) Then
             boardName = boardInfo.BoardName
+        Else
+            SetFunctionErrorInfo("galletecGetBoardInfo", galletecError)
         End If
         Return boardName
     End Function

@@ -526,10 +526,12 @@ Public Class ModuleLocator
 
         Dim galletecError = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
 
-        ' On failure the name stays String.Empty, and GetModelName then returns an empty model
-        ' name.
+        ' On failure the error is reported and the name stays String.Empty, and GetModelName then
+        ' returns an empty model name.
         If galletecError = GalletecErrors.GALLETEC_ERROR_NONE Then
             result = boardInfo.BoardName
+        Else
+            SetFunctionErrorInfo("galletecGetBoardInfo", galletecError)
         End If
 
         Return result

@@ -117,8 +117,8 @@ Public Class ModuleLocator
         Dim boardName As String = ""
         Dim boardInfo = New GalletecDriver.GALLETECBoardInfo(GalletecDriver.GALLETECBoardInfo_ID)
         Dim result As UInteger = GalletecDriver.galletecGetBoardInfo(boardIndex, boardInfo)
-        ' On failure the name stays empty and no error is reported.
-        If (result = GalletecErrors.GALLETEC_ERROR_NONE) Then boardName = boardInfo.BoardName
+        ' On failure the name stays empty and the error is reported.
+        If (result = GalletecErrors.GALLETEC_ERROR_NONE) Then boardName = boardInfo.BoardName Else SetFunctionErrorInfo("galletecGetBoardInfo", result)
         Return boardName
     End Function
 

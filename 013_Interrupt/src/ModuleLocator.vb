@@ -363,6 +363,8 @@ Public Class ModuleLocator
         gmError = galletecGetBoardInfo(boardIndex, boardInfo)
         If gmError = GALLETEC_ERROR_NONE Then
             boardName = boardInfo.BoardName
+        Else
+            SetFunctionErrorInfo("galletecGetBoardInfo", gmError)
         End If
 
         Return boardName
