@@ -184,6 +184,7 @@ Public Class FormMain
     Private Function ConfigureModule(inputModule As IInputModule) As UInteger
         If TypeOf inputModule Is AnalogInputModule Then
             ' The comboboxes are filled from 0 in order, so the index is the channel or range.
+            If coBoxChannels.SelectedIndex < 0 OrElse coBoxRanges.SelectedIndex < 0 Then Return GalletecErrors.GALLETEC_ERROR_INVALID_PARAMETER
             Dim errorCode = DirectCast(inputModule, AnalogInputModule).ConfigureModule(CUInt(coBoxChannels.SelectedIndex), CUInt(coBoxRanges.SelectedIndex))
             If errorCode <> GalletecErrors.GALLETEC_ERROR_NONE Then AddInfoTextLine($"Function galletecAISetChannelAndRange returned Error number: &H{errorCode:X}")
             Return errorCode
