@@ -92,8 +92,12 @@ Public Class InterruptTests
         compare.PortCompareValueText = "0ff"
         Assert.Equal("FF", compare.PortCompareValueText)
         Assert.True(_vm.EnableDisableIrqCommand.CanExecute(Nothing))
+        ' The window's enable button asks CanExecute again only when IsInputValid is announced.
+        Dim announced As New List(Of String)
+        AddHandler compare.PropertyChanged, Sub(s, e) announced.Add(e.PropertyName)
         compare.PortCompareValueText = "x1"
         Assert.False(_vm.EnableDisableIrqCommand.CanExecute(Nothing))
+        Assert.Contains("IsInputValid", announced)
     End Sub
 
     <Fact>
@@ -108,6 +112,8 @@ Public Class InterruptTests
         Assert.True(_vm.IsModuleAvailable)
         _vm.IrqWaitTimeoutText = "-1"
         Assert.False(_vm.EnableDisableIrqCommand.CanExecute(Nothing))
+        _vm.SelectedModule = _vm.IrqModules(1)
+        Assert.True(_vm.EnableDisableIrqCommand.CanExecute(Nothing))
     End Sub
 
     <Fact>
