@@ -494,12 +494,12 @@ EXPORT u32 galletecAIReadContinuousStart(u32 board, u32 m, u32 notifyAfter, u64 
     return e;
 }
 
-EXPORT u32 galletecAIReadContinuous(u32 board, u32 m, u32 frameLength, u32 n, u32 *frames, int *waitForData, u32 *returned)
+EXPORT u32 galletecAIReadContinuous(u32 board, u32 m, u32 frameLength, u32 n, u32 *frames, int waitForData, u32 *returned)
 {
     u32 e = check_module(board, m, T_AI);
     if (e) return e;
     if (frameLength != (u32)g_modules[m].aiListCount) return E_AI_INVALID_FRAME_LENGTH;
-    return take(m, n, frames, waitForData && *waitForData, returned, 1);
+    return take(m, n, frames, waitForData, returned, 1);
 }
 
 EXPORT u32 galletecAIReadContinuousStatus(u32 board, u32 m, int waitForIdle, u32 *available, int *running)

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports AIReadContinuous.CYNOTEC.Boards
 Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
@@ -97,6 +98,20 @@ Public Class AIReadContinuousTests
         events = Acquire(aiModule, AddressOf aiModule.CancelAcquisition)
         Assert.False(aiModule.ModuleIsBusy)
         Assert.DoesNotContain(PropertyType.AcquisitionErrorOccurred, events)
+    End Sub
+
+    <Fact>
+    Public Sub AContinuousReadThatDoesNotWaitForDataReturnsAtOnce()
+        Dim aiModule = ChosenModule()
+        aiModule.InitAcquisition()
+        Assert.Equal(0UI, GalletecDriver.galletecAIReadContinuousStart(aiModule.BoardIndex, aiModule.ModuleIndex, 1000, 0, Nothing, IntPtr.Zero))
+        ' 5000 frames take 5 s at 1 kHz; a read with waitForData False returns what has come.
+        Dim frames(2 * 5000 - 1) As UInteger, returned As UInteger
+        Dim watch = Diagnostics.Stopwatch.StartNew()
+        Assert.Equal(0UI, GalletecDriver.galletecAIReadContinuous(aiModule.BoardIndex, aiModule.ModuleIndex, 2, 5000, frames, False, returned))
+        Assert.InRange(watch.ElapsedMilliseconds, 0L, 1000L)
+        Assert.InRange(returned, 0UI, 999UI)
+        GalletecDriver.galletecStop(aiModule.BoardIndex, aiModule.ModuleIndex)
     End Sub
 
     <Fact>

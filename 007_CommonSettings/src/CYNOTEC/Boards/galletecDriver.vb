@@ -532,7 +532,7 @@ Public NotInheritable Class GalletecDriver
                                                frameLength As UInteger,
                                                numberOfFramesRequired As UInteger,
                                                frames As UInteger(),
-                                               ByRef waitForData As Boolean,
+                                               waitForData As Boolean,
                                                ByRef numberOfFramesReturned As UInteger) As UInteger
     End Function
     <DllImport("galletecDevice.dll", _
