@@ -63,7 +63,7 @@ Public NotInheritable Class GalletecDriver
                                     Id As UInteger,
                                     subId As UInteger,
                                     bufferSize As UInteger,
-                                    ByRef buffer As Byte(),
+                                    buffer As Byte(),
                                     ByRef infoSize As UInteger) As UInteger
     End Function
 
@@ -1427,7 +1427,7 @@ Public NotInheritable Class GalletecDriver
     ''' already been collected.
     ''' </summary>
     <UnmanagedFunctionPointer(CallingConvention.StdCall)>
-    Public Delegate Function galletecReadContinuousCallback(boardIndex As UInteger, moduleIndex As UInteger, numberOfValuesAvailable As UInteger, ByRef values As UInteger(), galletecError As UInteger, userContext As IntPtr, reasonForCall As UInteger) As UInteger
+    Public Delegate Function galletecReadContinuousCallback(boardIndex As UInteger, moduleIndex As UInteger, numberOfValuesAvailable As UInteger, values As IntPtr, galletecError As UInteger, userContext As IntPtr, reasonForCall As UInteger) As UInteger
 
     ''' <summary>
     ''' The values pointer refers to memory owned by the driver. Data is copied into it, for example
@@ -1443,7 +1443,7 @@ Public NotInheritable Class GalletecDriver
     ''' analog input read has been stopped.
     ''' </summary>
     <UnmanagedFunctionPointer(CallingConvention.StdCall)>
-    Public Delegate Function galletecAIReadContinuousCallback(boardIndex As UInteger, moduleIndex As UInteger, numberOfFramesAvailable As UInteger, ByRef frames As UInteger(), galletecError As UInteger, userContext As IntPtr, reasonForCall As UInteger) As UInteger
+    Public Delegate Function galletecAIReadContinuousCallback(boardIndex As UInteger, moduleIndex As UInteger, numberOfFramesAvailable As UInteger, frames As IntPtr, galletecError As UInteger, userContext As IntPtr, reasonForCall As UInteger) As UInteger
 
     ''' <summary>
     ''' The SizeOf helpers return the marshaled byte count to pass as a size argument, for example
